@@ -7,7 +7,7 @@ Module Greek
     ''' Indexed by byte value. InitWC_cp1253 fills positions from &amp;H80 up, and anything it skips
     ''' stays 0.
     ''' </summary>
-    Private WC_cp1253(254) As Short
+    Private WC_cp1253(255) As Short
 
     'cp1253 - Windows Greek 
     Public Function cp1253ToString(ByVal inBytes() As Byte) As String

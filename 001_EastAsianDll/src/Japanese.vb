@@ -6,6 +6,9 @@ Partial Module Japanese
     ''' </summary>
     Private WC_cp932(254, 254) As Short
 
+    ' ASCII SUB (&H1A), read through Asc() below.
+    Private Const vbSub As String = ChrW(&H1A)
+
     Public Function cp932ToString(ByVal inBytes As Byte()) As String
 
         Dim strW As String = ""

@@ -8,7 +8,7 @@ Partial Module Korean
         wcStr = ""
         cp = 0
         Do
-            If inBytes(cp) <= &H50 Then
+            If inBytes(cp) <= &H80 Then
                 wc = inBytes(cp)
             ElseIf inBytes(cp) = &HFF Then
                 wc = &HFFFFF8F7

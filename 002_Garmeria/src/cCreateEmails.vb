@@ -249,6 +249,7 @@ Public Class cCreateEmails
             EmailType = cMailer.eEmailType.Text
         End If
         If My.Settings.DeliveryMethod = "SMTP" Then
+            CreateMailer()
         End If
         Try
             If My.Settings.DeliveryMethod = "SMTP" Then
@@ -977,6 +978,7 @@ FN:
         ' If the settings are not valid, cMailer stays Nothing.
         If ValidUserSettings() Then
             Me.cMailer = New cMailer(My.Settings.Server, My.Settings.Username, My.Settings.Password, My.Settings.Domain)
+            Me.cMailer.Port = Val(My.Settings.Port)
         End If
     End Sub
     Public Sub GetAllowStaticContent()

@@ -439,7 +439,7 @@ Public Class cDataReader
 
     End Function
 
-    Public ReadOnly Property Sheets(Optional ByVal SheetNumber As Integer = 0) As Object
+    Default Public ReadOnly Property Sheets(ByVal SheetNumber As Integer) As Object
         Get
             Dim dtXls As DataTable
             Dim dwXls As DataRow

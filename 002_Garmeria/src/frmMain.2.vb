@@ -5,12 +5,6 @@ Partial Public Class frmMain
     Friend WithEvents InsertToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents lblStatus As System.Windows.Forms.ToolStripStatusLabel
 
-    Public OutlookFolders As DataTable
-    Public Contacts As DataTable
-    Public Outlook
-
-    Public Importance As Integer
-
     Private FileName As String
     Private Attachments As Collection
 

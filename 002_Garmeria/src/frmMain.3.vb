@@ -253,10 +253,6 @@ Partial Public Class frmMain
         Application.DoEvents()
     End Sub
 
-    Public SQL As String
-    Public EmailField As String
-    Public NameField As String
-
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         LoadFile()
     End Sub

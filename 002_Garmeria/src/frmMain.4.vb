@@ -172,7 +172,7 @@ Partial Public Class frmMain
     End Function
 
     Function UploadImages(ByVal HTML As String) As String
-        Dim U As New FileUpload
+        Dim U As New FileUploadSvc.FileUpload
 
         Dim Web As New HTMLDOM(HTML)
         Dim Path As String
@@ -208,7 +208,7 @@ Partial Public Class frmMain
                 Catch ex As Exception
                 End Try
 
-                U.UploadFile(NewPath)
+                U.UploadFile(IO.File.ReadAllBytes(NewPath), GetFile(NewPath), "upload")
 
                 ' No separator is added before "upload\", so UploadURL must already end with one.
                 NewLink = My.Settings.UploadURL.Trim & "upload\" & GetFile(NewPath)
@@ -599,7 +599,7 @@ Partial Public Class frmMain
 
                     ' Waits about three seconds after Word quits before the RTF file is read. A
                     ' failed load is ignored.
-                    Do Until wait.iElapsed() >= 3
+                    Do Until wait.iElapsed >= 3
                         Application.DoEvents()
                     Loop
 

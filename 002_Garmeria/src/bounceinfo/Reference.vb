@@ -125,6 +125,23 @@ Namespace bounceinfo
     End Class
 
     '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Xml", "2.0.50727.832"), _
+     System.SerializableAttribute(), _
+     System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://tempuri.org/")> _
+    Public Enum ListType
+
+        '''<remarks/>
+        Subject
+
+        '''<remarks/>
+        Sender
+    End Enum
+
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.42")> _
+    Public Delegate Sub GetListCompletedEventHandler(ByVal sender As Object, ByVal e As GetListCompletedEventArgs)
+
+    '''<remarks/>
     <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.42"), _
      System.Diagnostics.DebuggerStepThroughAttribute(), _
      System.ComponentModel.DesignerCategoryAttribute("code")> _

@@ -1,0 +1,2 @@
+Public Class frmWarning
+End Class

@@ -1,0 +1,22 @@
+' Stand-in for the outside control RichTextBoxPrintCtrl (a RichTextBox that can print itself).
+' Print draws the text from one character index to another inside the page's margin bounds and
+' returns the index of the first character that did not fit.
+Imports System.Drawing.Printing
+
+Namespace RichTextBoxPrintCtrl.RichTextBoxPrintCtrl
+    Public Class RichTextBoxPrintCtrl
+        Inherits RichTextBox
+
+        Public Function Print(ByVal charFrom As Integer, ByVal charTo As Integer, ByVal e As PrintPageEventArgs) As Integer
+            If charFrom >= charTo Then Return charTo
+            Dim text As String = Me.Text.Substring(charFrom, charTo - charFrom)
+            Dim bounds As RectangleF = e.MarginBounds
+            Dim fitted, lines As Integer
+            Using format As New StringFormat(StringFormatFlags.LineLimit)
+                e.Graphics.MeasureString(text, Me.Font, bounds.Size, format, fitted, lines)
+                e.Graphics.DrawString(text.Substring(0, fitted), Me.Font, Brushes.Black, bounds, format)
+            End Using
+            Return charFrom + fitted
+        End Function
+    End Class
+End Namespace
