@@ -545,13 +545,18 @@ Public Class cMailer
         UserState.Add(Recip)
         UserState.Add(R)
 
+        ' The handler is attached before the send starts: attached after it, a send that ends at
+        ' once (a refused connection) finished unseen and the run waited for it for ever.
+        AddHandler Client.SendCompleted, AddressOf SendComplete
         Client.SendAsync(MailMessage, UserState)
 
-        AddHandler Client.SendCompleted, AddressOf SendComplete
 
     End Sub
 
     Public Sub SendComplete(ByVal Sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs)
+        ' Sends started on the sending thread end on pool threads, several at once: one at a time
+        ' here, or they add rows and copy the tables for the log together and fail.
+        SyncLock Me
         Dim recipient As Mail.MailAddress
         Dim R As DataRow
         Try
@@ -598,5 +603,6 @@ b:
             State = eState.Ready
             SaveLog(ResTbl)
         End If
+        End SyncLock
     End Sub
 End Class

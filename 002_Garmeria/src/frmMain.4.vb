@@ -50,6 +50,9 @@ Partial Public Class frmMain
             ' Finish as soon as it runs again. Resume throws when the thread is not suspended, and
             ' that exception is ignored.
             SendMail.StartStop = cCreateEmails.eStartStop.Finish
+            ' A paused run is resumed through btnPause, which also resets it: left in its Resume
+            ' state, the next run's first Pause called Resume on a running thread, which throws.
+            If iStartStop = 1 Then btnPause_Click(btnPause, e)
             Try
                 Th.Resume()
             Catch ex As Exception
