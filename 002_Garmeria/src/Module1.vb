@@ -201,8 +201,9 @@ Module Module1
     End Function
 
     Public Function GetPath(ByVal FileName As String) As String
-        ' The name must contain "\" or Substring throws.
-        GetPath = FileName.Substring(0, FileName.LastIndexOf("\"))
+        ' The last "\" or "/" ends the folder (a dialog under Mono gives "/" paths); with neither,
+        ' Substring throws.
+        GetPath = FileName.Substring(0, Math.Max(FileName.LastIndexOf("\"), FileName.LastIndexOf("/")))
     End Function
 
     Public Function GetUserSetting(ByVal strSetting As String) As String
