@@ -369,7 +369,7 @@ Partial Public Class frmMain
                 Else
                     If MsgBox("Mailing List already exists, overwrite?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                         'Mailing Exists see if user wants to overwrite
-                        AddMailing(dt, MailingList)
+                        AddMailing(dt, GetMailingListPath() & MailingList & ".lst")
                         MsgBox(rows & " contacts added", MsgBoxStyle.Information)
                     End If
                 End If
