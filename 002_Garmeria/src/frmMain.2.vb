@@ -215,6 +215,7 @@ Partial Public Class frmMain
         End Try
         lstTable.Text = ""
 
+        If Not System.IO.Directory.Exists(GetMailingListPath) Then System.IO.Directory.CreateDirectory(GetMailingListPath)
         For Each FilePath As String In System.IO.Directory.GetFiles(GetMailingListPath)
             ListFile = New System.IO.FileInfo(FilePath)
             If ListFile.Extension = ".lst" Then
