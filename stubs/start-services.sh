@@ -1,0 +1,31 @@
+#!/usr/bin/env bash
+# Starts the real local services the program's jobs and the tests use. Idempotent: a service
+# already running is left as it is. Run as root (it writes /etc and starts daemons).
+set -u
+
+# MariaDB (recipients from a database, job G8): the server on 127.0.0.1, a database garmeria
+# with a sample table contacts (Name, Email), and the ODBC DSN "garmeria" for it. The DSN sets
+# SQL_MODE=MSSQL so that the program's [table] quoting is understood.
+if ! mariadb-admin ping >/dev/null 2>&1; then
+  mkdir -p /run/mysqld; chown mysql /run/mysqld
+  (mariadbd --user=mysql --bind-address=127.0.0.1 >/tmp/mariadbd.log 2>&1 &)
+  for i in $(seq 60); do mariadb-admin ping >/dev/null 2>&1 && break; sleep 0.5; done
+fi
+mariadb <<'SQL'
+CREATE DATABASE IF NOT EXISTS garmeria;
+CREATE USER IF NOT EXISTS 'garmeria'@'localhost' IDENTIFIED BY 'garmeria';
+GRANT ALL ON garmeria.* TO 'garmeria'@'localhost';
+CREATE TABLE IF NOT EXISTS garmeria.contacts (Name VARCHAR(100), Email VARCHAR(200));
+INSERT INTO garmeria.contacts SELECT * FROM (SELECT 'Alice Archer', 'alice@example.com' UNION ALL
+  SELECT 'Bob Baker', 'bob@example.org' UNION ALL SELECT 'Carol Alden', 'carol@example.net') s
+  WHERE NOT EXISTS (SELECT 1 FROM garmeria.contacts);
+SQL
+grep -q '^\[garmeria\]' /etc/odbc.ini 2>/dev/null || cat >>/etc/odbc.ini <<'INI'
+[garmeria]
+Driver=MariaDB Unicode
+Server=localhost
+Database=garmeria
+User=garmeria
+Password=garmeria
+InitStmt=SET SQL_MODE='MSSQL'
+INI
