@@ -258,6 +258,8 @@ Public Class cCreateEmails
                 cMailer.ErrContacts = ErrContacts
             Else
                 If My.Settings.OutlookOffline = True Then
+                    ' Outlook is made here when no send has made it yet; otherwise offline mode was skipped.
+                    If Outlook Is Nothing Then Outlook = CreateObject("Outlook.Application")
 
                     OutlookOffline(Outlook, True)
 

@@ -230,6 +230,8 @@ Partial Public Class frmMain
 
     Public Sub LoadOutlookContactFolders()
         Try
+            ' Outlook is created on first use, as for bounces; a failure shows the message below.
+            If Outlook Is Nothing Then Outlook = CreateObject("Outlook.Application")
             If Outlook Is Nothing Then
                 MsgBox("Error connecting to Outlook", MsgBoxStyle.Information)
                 Exit Sub
