@@ -1,0 +1,67 @@
+Imports System.Reflection
+Imports System.Text.RegularExpressions
+
+''' <summary>
+''' G18, G19 and the bounce lists of G17: the program's web service calls against the local host
+''' (stubs/ServiceHost, started by stubs/start-services.sh; app.config points the settings there).
+''' </summary>
+<Collection("Forms")>
+Public Class WebServiceTests
+
+    ''' <summary>
+    ''' Mono's settings provider reads the config file of the entry assembly (the test runner's),
+    ''' not Garmeria.Tests.dll.config (the program's app.config): hand its application settings on.
+    ''' </summary>
+    Public Shared Sub UseAppConfig()
+        For Each s As Configuration.SettingElement In AppSettings
+            Garmeria.My.MySettings.Default(s.Name) = s.Value.ValueXml.InnerText
+        Next
+    End Sub
+
+    Private Shared ReadOnly AppSettings As Configuration.SettingElementCollection =
+        CType(Configuration.ConfigurationManager.GetSection("applicationSettings/Garmeria.My.MySettings"), Configuration.ClientSettingsSection).Settings
+
+    Public Sub New()
+        UseAppConfig()
+    End Sub
+
+    <Fact>
+    Public Sub G18_RegisterIsRefused_StaysUnactivatedAndWritesNoKeyFile()
+        Using main As New frmMain, f As New frmRegister(main)
+            f.Show()
+            f.txtEmail.Text = "me@example.com"
+            f.txtRegistration.Text = "ABCD-1234"
+            Dim message As String = Nothing
+            WithDialogs(Sub() f.btnRegister.PerformClick(),
+                        Sub(d) message = d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(d))
+            Assert.Equal("Product Activation failed.", message)
+            Assert.False(main.Activated)
+            Assert.True(main.ActivateProductToolStripMenuItem.Enabled)
+            Assert.False(File.Exists(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), GetFingerPrint() & ".pcf")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub G19_UploadImages_StoresTheImageOnTheHostAndLinksItThere()
+        Dim images As String = Path.Combine(Path.GetTempPath(), "images")
+        Directory.CreateDirectory(images)
+        File.Delete(Path.Combine(images, GetUniqueImgName()))
+        Dim bytes() As Byte = Guid.NewGuid().ToByteArray()
+        File.WriteAllBytes(Path.Combine(images, "logo.png"), bytes)
+        Using main As New frmMain
+            Dim html As String = main.UploadImages("<html><body><p>Hi</p><img src=""file:///C:/pics/logo.png""></body></html>")
+            Dim link As String = Regex.Match(html, "src=""([^""]+)""").Groups(1).Value
+            Assert.Equal(Garmeria.My.MySettings.Default.UploadURL & "upload\" & GetUniqueImgName(), link)
+            Assert.Equal(bytes, New Net.WebClient().DownloadData(link))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub G17_BounceListsHoldSubjectsAndSenders()
+        Dim Bw As New bounceinfo.bounceinfo
+        Dim items = Function(t As bounceinfo.ListType) Bw.GetList(t).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("item").ToString())
+        Assert.Contains("Undelivered Mail", items(bounceinfo.ListType.Subject))
+        Assert.Contains("mailer-daemon", items(bounceinfo.ListType.Sender))
+    End Sub
+
+End Class
