@@ -50,7 +50,8 @@ Public Class EMail
         From = message.From.ToString()
         [To] = message.To.ToString()
         UniqueID = uid
-        Body = If(message.TextBody, If(message.HtmlBody, ""))
+        ' Lines end in CRLF as in the mail (the program splits on it); MailKit hands on LF alone.
+        Body = If(message.TextBody, If(message.HtmlBody, "")).Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
         For Each part As MimeKit.MimeEntity In message.Attachments
             Attachments.Add(New EMailAttachment(part))
         Next

@@ -18,6 +18,7 @@ Module ServiceHost
     ReadOnly UploadDir As String = IO.Path.Combine(Here, "files")
 
     Sub Main()
+        Pop3Server.Start()
         Dim listener As New HttpListener
         listener.Prefixes.Add("http://127.0.0.1:8089/")
         listener.Start()

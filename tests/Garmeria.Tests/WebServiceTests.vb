@@ -2,8 +2,9 @@ Imports System.Reflection
 Imports System.Text.RegularExpressions
 
 ''' <summary>
-''' G18, G19 and the bounce lists of G17: the program's web service calls against the local host
+''' G18 and G19: the program's web service calls against the local host
 ''' (stubs/ServiceHost, started by stubs/start-services.sh; app.config points the settings there).
+''' The bounce lists (bounceinfo) are tested through cBounces in BounceTests.
 ''' </summary>
 <Collection("Forms")>
 Public Class WebServiceTests
@@ -54,14 +55,6 @@ Public Class WebServiceTests
             Assert.Equal(Garmeria.My.MySettings.Default.UploadURL & "upload\" & GetUniqueImgName(), link)
             Assert.Equal(bytes, New Net.WebClient().DownloadData(link))
         End Using
-    End Sub
-
-    <Fact>
-    Public Sub G17_BounceListsHoldSubjectsAndSenders()
-        Dim Bw As New bounceinfo.bounceinfo
-        Dim items = Function(t As bounceinfo.ListType) Bw.GetList(t).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("item").ToString())
-        Assert.Contains("Undelivered Mail", items(bounceinfo.ListType.Subject))
-        Assert.Contains("mailer-daemon", items(bounceinfo.ListType.Sender))
     End Sub
 
 End Class

@@ -1,0 +1,70 @@
+''' <summary>
+''' G17: bounce backs read by POP3 from the local server (stubs/ServiceHost/Pop3Server.vb, mailbox
+''' "bounces": two bounces, a subscribe and an unsubscribe mail) and matched against the lists of
+''' the local bounceinfo service.
+''' </summary>
+<Collection("Forms")>
+Public Class BounceTests
+
+    Public Sub New()
+        WebServiceTests.UseAppConfig()
+        With Garmeria.My.MySettings.Default
+            .RetrievalMethod = "POP3"
+            .POPServer = "127.0.0.1:1110"
+            .POPUser = "bounces"
+            .POPPass = "secret"
+            .AutoRemoveFromServer = False
+        End With
+    End Sub
+
+    ''' <summary>Runs RetrieveBounces as the program does and waits for its worker to finish.</summary>
+    Private Function Retrieve() As cBounces
+        Dim bounces As New cBounces
+        Dim done As Boolean
+        AddHandler bounces.BouncesAddedComplete, Sub() done = True
+        bounces.RetrieveBounces()
+        Assert.True(WaitFor(Function() done))
+        Return bounces
+    End Function
+
+    <Fact>
+    Public Sub G17_AddressesBouncedBySubjectOrSenderAreFoundAndBlocked()
+        Dim bounces As cBounces = Retrieve()
+        ' anna's bounce is known by its subject, ben's by its sender (MAILER-DAEMON).
+        Assert.Equal({"anna@example.net", "ben@example.org"}, bounces.Bounces.Rows.Cast(Of DataRow).Select(Function(r) r("Email").ToString()).OrderBy(Function(m) m))
+        bounces.AddBouncesToBlocked()
+        Assert.True(IsEmailBlocked("anna@example.net"))
+        Assert.True(IsEmailBlocked("ben@example.org"))
+        Assert.False(IsEmailBlocked("carla@example.com"))
+    End Sub
+
+    <Fact(Skip:="ProcessSubscriptions makes a frmMailing, whose constructor throws on Mono: frmMailing.resx holds no ImageList1.ImageStream (G16)")>
+    Public Sub G17_SubscribeAddsTheSenderToTheNamedListAndUnsubscribeRemovesIt()
+        Dim news As New DataTable("Contacts")
+        news.Columns.Add("Email")
+        news.Rows.Add("dan@example.com")
+        news.Rows.Add("eve@example.com")
+        Directory.CreateDirectory(GetMailingListPath())
+        AddMailing(news, GetMailingListPath() & "News.lst")
+
+        Retrieve().ProcessSubscriptions()
+        Dim list = New frmMailing().GetList(GetMailingListPath() & "News.lst").Rows.Cast(Of DataRow).Select(Function(r) r("Email").ToString())
+        Assert.Equal({"carla@example.com", "eve@example.com"}, list.OrderBy(Function(m) m))
+    End Sub
+
+    <Fact>
+    Public Sub G17_BounceBacksDialogListsWhatItFindsAndClearsBusyBounceOnClose()
+        Using main As New frmMain
+            main.Show()
+            Dim rows As Integer
+            WithDialogs(Sub() main.BounceBacksToolStripMenuItem.PerformClick(),
+                        Sub(d)
+                            WaitFor(Function() Find(Of Button)(d, "btnBlock").Enabled)
+                            rows = Find(Of DataGridView)(d, "dgBounces").Rows.Count
+                        End Sub)
+            Assert.Equal(4, rows)
+            Assert.False(main.BusyBounce)
+        End Using
+    End Sub
+
+End Class
