@@ -215,6 +215,7 @@ Partial Public Class frmMain
         End Try
         lstTable.Text = ""
 
+        If Not System.IO.Directory.Exists(GetMailingListPath) Then System.IO.Directory.CreateDirectory(GetMailingListPath)
         For Each FilePath As String In System.IO.Directory.GetFiles(GetMailingListPath)
             ListFile = New System.IO.FileInfo(FilePath)
             If ListFile.Extension = ".lst" Then
@@ -230,6 +231,8 @@ Partial Public Class frmMain
 
     Public Sub LoadOutlookContactFolders()
         Try
+            ' Outlook is created on first use, as for bounces; a failure shows the message below.
+            If Outlook Is Nothing Then Outlook = CreateObject("Outlook.Application")
             If Outlook Is Nothing Then
                 MsgBox("Error connecting to Outlook", MsgBoxStyle.Information)
                 Exit Sub
