@@ -15,9 +15,9 @@ for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   [ $code -eq 0 ] || rc=1
   line=$(echo "$out" | grep -E 'Total: [0-9]+' | tail -1)
   t=$(echo "$line" | sed -E 's/.*Total: ([0-9]+).*/\1/'); f=$(echo "$line" | sed -E 's/.*Failed: ([0-9]+).*/\1/')
-  e=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/')
-  [ -n "$line" ] || { t=0; f=1; e=0; }
-  passed=$((passed + t - f)); failed=$((failed + f + e))
+  e=$(echo "$line" | sed -E 's/.*Errors: ([0-9]+).*/\1/'); k=$(echo "$line" | sed -E 's/.*Skipped: ([0-9]+).*/\1/')
+  [ -n "$line" ] || { t=0; f=1; e=0; k=0; }
+  passed=$((passed + t - f - k)); failed=$((failed + f + e))
 done
 echo "$passed passed, $failed failed"
 exit $rc

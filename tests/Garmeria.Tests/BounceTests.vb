@@ -38,7 +38,7 @@ Public Class BounceTests
         Assert.False(IsEmailBlocked("carla@example.com"))
     End Sub
 
-    <Fact(Skip:="ProcessSubscriptions makes a frmMailing, whose constructor throws on Mono: frmMailing.resx holds no ImageList1.ImageStream (G16)")>
+    <Fact>
     Public Sub G17_SubscribeAddsTheSenderToTheNamedListAndUnsubscribeRemovesIt()
         Dim news As New DataTable("Contacts")
         news.Columns.Add("Email")
