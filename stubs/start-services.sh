@@ -42,3 +42,10 @@ if ! answers 8089; then
   nohup setsid mono stubs/ServiceHost/bin/Debug/net48/ServiceHost.exe >"$log/garmeria-services.log" 2>&1 &
   wait_port 8089 && wait_port 1110
 fi
+
+# SMTP (send and preview a mailing, jobs G11 and G13): Python's debugging server on
+# 127.0.0.1:2525 takes every mail and prints it to its log.
+if ! answers 2525; then
+  nohup setsid /usr/bin/python3 -u -m smtpd -n -c DebuggingServer 127.0.0.1:2525 >"$log/garmeria-smtp.log" 2>&1 &
+  wait_port 2525
+fi

@@ -142,6 +142,7 @@ Public Class SendTests
     Public Sub G11_StopWhilePausedLeavesPauseReadyForTheNextRun()
         Using smtp As New SmtpListener, f As frmMain = Mailing("ann@example.com", "bob@example.com")
             UseServer(smtp)
+            ' Paused, then stopped; the next run then pauses and resumes and sends to both.
             WithDialogs(Sub()
                             f.btnSend.PerformClick()
                             f.btnPause.PerformClick()
