@@ -8,6 +8,8 @@ packages=${NUGET_PACKAGES:-$HOME/.nuget/packages}
 runner="$packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 # The program keeps its settings and files under the user's folders: give the tests fresh ones.
 export HOME=$(mktemp -d) XDG_CONFIG_HOME= MONO_IOMAP=all
+# The stand-ins for host programs (Explorer) are found on the PATH.
+export PATH="$PWD/stubs:$PATH"
 rc=0; passed=0; failed=0
 for dll in tests/*/bin/Debug/net48/*.Tests.dll; do
   out=$(xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none 2>&1); code=$?

@@ -26,6 +26,8 @@ Partial Class frmInput
         '
         'txtEmails
         '
+        ' Enter starts a new line instead of pressing OK, so several addresses can be typed.
+        Me.txtEmails.AcceptsReturn = True
         Me.txtEmails.Location = New System.Drawing.Point(12, 12)
         Me.txtEmails.Multiline = True
         Me.txtEmails.Name = "txtEmails"

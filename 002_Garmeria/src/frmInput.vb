@@ -11,7 +11,9 @@ Public Class frmInput
     ''' Hands the typed addresses, one a line, to frmBlocked.NewEmails; Cancel leaves it "".
     ''' </summary>
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        Blocked.NewEmails = txtEmails.Text.Trim
+        ' Lines, not Text: Mono joins typed lines with LF only, which AddEmails (split on CRLF) took
+        ' for one invalid address.
+        Blocked.NewEmails = Join(txtEmails.Lines, vbCrLf).Trim
         Me.Close()
     End Sub
 End Class

@@ -165,7 +165,9 @@ Public Class frmLog
             Return 0
         End If
         frmBlocked.LoadData()
-        BlockedData.ReadXml(GetBlockedFile)
+        ' BlockedData is not used further; before the first blocked address there is no file, and
+        ' reading it unguarded threw, so nothing was added.
+        If IO.File.Exists(GetBlockedFile) Then BlockedData.ReadXml(GetBlockedFile)
 
         For Each row As DataRow In Contacts.Tables(0).Rows
             ' Only a Result of exactly "Fail" counts here.
