@@ -233,7 +233,8 @@ Namespace Outlook
             Dim m As MimeKit.MimeMessage = MimeKit.MimeMessage.Load(Path.Combine([NameSpace].Store(), EntryID))
             [To] = String.Join("; ", m.To.Mailboxes.Select(Function(x) x.Address))
             Subject = m.Subject
-            Body = m.TextBody
+            ' Outlook gives bodies with CRLF line ends (the bounce scan splits on them).
+            Body = If(m.TextBody, "").Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
             HTMLBody = m.HtmlBody
             SenderEmailAddress = m.From.Mailboxes.Select(Function(x) x.Address).FirstOrDefault()
             Importance = m.Importance

@@ -53,6 +53,29 @@ Public Class BounceTests
     End Sub
 
     <Fact>
+    Public Sub G17_OutlookRetrievalReadsTheInboxOfTheOutlookMailbox()
+        Dim store As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "Inbox")).Parent.FullName
+        File.Copy(Path.Combine(ServiceMailbox, "1-undelivered.eml"), Path.Combine(store, "Inbox", "1.eml"))
+        File.Copy(Path.Combine(ServiceMailbox, "2-report.eml"), Path.Combine(store, "Inbox", "2.eml"))
+        Environment.SetEnvironmentVariable("GARMERIA_OUTLOOK_STORE", store)
+        Garmeria.My.MySettings.Default.RetrievalMethod = "Outlook"
+        Try
+            Dim bounces As New cBounces
+            Dim done As Boolean
+            AddHandler bounces.BouncesAddedComplete, Sub() done = True
+            bounces.Outlook = CreateObject("Outlook.Application")
+            bounces.RetrieveBounces()
+            Assert.True(WaitFor(Function() done))
+            Assert.Equal({"anna@example.net", "ben@example.org"}, bounces.Bounces.Rows.Cast(Of DataRow).Select(Function(r) r("Email").ToString()).OrderBy(Function(m) m))
+        Finally
+            Environment.SetEnvironmentVariable("GARMERIA_OUTLOOK_STORE", Nothing)
+            Directory.Delete(store, True)
+        End Try
+    End Sub
+
+    Private Shared ReadOnly ServiceMailbox As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "ServiceHost", "mailbox", "bounces")
+
+    <Fact>
     Public Sub G17_BounceBacksDialogListsWhatItFindsAndClearsBusyBounceOnClose()
         Using main As New frmMain
             main.Show()
