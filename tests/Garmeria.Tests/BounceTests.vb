@@ -18,8 +18,8 @@ Public Class BounceTests
     End Sub
 
     ''' <summary>Runs RetrieveBounces as the program does and waits for its worker to finish.</summary>
-    Private Function Retrieve() As cBounces
-        Dim bounces As New cBounces
+    Private Function Retrieve(Optional ByVal outlook As Object = Nothing) As cBounces
+        Dim bounces As New cBounces With {.Outlook = outlook}
         Dim done As Boolean
         AddHandler bounces.BouncesAddedComplete, Sub() done = True
         bounces.RetrieveBounces()
@@ -60,12 +60,7 @@ Public Class BounceTests
         Environment.SetEnvironmentVariable("GARMERIA_OUTLOOK_STORE", store)
         Garmeria.My.MySettings.Default.RetrievalMethod = "Outlook"
         Try
-            Dim bounces As New cBounces
-            Dim done As Boolean
-            AddHandler bounces.BouncesAddedComplete, Sub() done = True
-            bounces.Outlook = CreateObject("Outlook.Application")
-            bounces.RetrieveBounces()
-            Assert.True(WaitFor(Function() done))
+            Dim bounces As cBounces = Retrieve(CreateObject("Outlook.Application"))
             Assert.Equal({"anna@example.net", "ben@example.org"}, bounces.Bounces.Rows.Cast(Of DataRow).Select(Function(r) r("Email").ToString()).OrderBy(Function(m) m))
         Finally
             Environment.SetEnvironmentVariable("GARMERIA_OUTLOOK_STORE", Nothing)
