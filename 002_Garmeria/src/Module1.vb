@@ -328,9 +328,8 @@ Module Module1
         Return Now.Year & "_" & Now.Month & "_" & Now.Day & "_" & Format(Now, "HHmm").ToString()
     End Function
     Public Function GetUniqueImgName() As String
-        ' No separators and minute resolution, so calls within the same minute return the same
-        ' name.
-        Return Now.Year & Now.Month & Now.Day & Format(Now, "HHmm").ToString() & ".png"
+        ' The minute it was made, then a new GUID, so every call gives a name of its own.
+        Return Now.Year & Now.Month & Now.Day & Format(Now, "HHmm").ToString() & Guid.NewGuid().ToString("N") & ".png"
     End Function
 
     Public Function GetLogPath() As String

@@ -425,6 +425,7 @@ Public Class cCreateEmails
                                     ' For SMTP the failure goes into the mailer's own counters and
                                     ' error table, with an empty body and no contact row.
                                     cMailer.iFail += 1
+                                    cMailer.iMailCount += 1
                                     Me.cMailer.AddError(Subject, drCont(NameField).ToString, drCont(EmailField).ToString, "Fail", String.Empty, Nothing)
                                     GoTo NextOne
                                 End If
@@ -476,6 +477,7 @@ Public Class cCreateEmails
 
                                 Else
                                     cMailer.iFail += 1
+                                    cMailer.iMailCount += 1
                                     Me.cMailer.AddError(Subject, drCont(NameField).ToString, drCont(EmailField).ToString, "Fail", String.Empty, Nothing)
                                     GoTo NextOne
                                 End If
@@ -631,6 +633,15 @@ FullStop:
                 Catch ex As Exception
 
                 End Try
+
+                ' Contacts refused before a mail was built end no send: when they end the run, or
+                ' every send has already answered, the run is complete here.
+                SyncLock cMailer
+                    If cMailer.MailsProcessed() >= cMailer.iMailCount Then
+                        cMailer.State = eState.Ready
+                        cMailer.SaveLog(cMailer.ResTbl)
+                    End If
+                End SyncLock
 
 
                 ' Polls the mailer until it reports Ready or the user stops, pumping messages so
@@ -807,12 +818,14 @@ UserCancel:
         ' accepts a blank string.
         If Not IsValidEmail(strTo) Then
             cMailer.iFail += 1
+            cMailer.iMailCount += 1
             Me.cMailer.AddError(Subject, Name, strTo, "Invalid email address", Body, r)
             Return "Invalid email address"
 
         End If
         If Trim(strTo) = "" Then
             cMailer.iFail += 1
+            cMailer.iMailCount += 1
             Me.cMailer.AddError(Subject, Name, strTo, "Blank email address", Body, r)
             Return "Blank email sddress"
 
@@ -826,6 +839,7 @@ UserCancel:
             End If
         Catch ex As Exception
             cMailer.iFail += 1
+            cMailer.iMailCount += 1
             Me.cMailer.AddError(Subject, Name, strTo, "Error creating SMTP mail", Body, r)
             Return "Error creating SMTP mail"
 

@@ -21,8 +21,8 @@ Public Class cMailer
 
     Private Property Recip As MailAddress 'Message Recipient
     ''' <summary>
-    ''' Counts the messages built by NewMail. When MailsProcessed reaches this number the batch is
-    ''' finished and the results log is written.
+    ''' Counts the messages built by NewMail and the contacts refused before one was built. When
+    ''' MailsProcessed reaches this number the batch is finished and the results log is written.
     ''' </summary>
     Public Property iMailCount As Integer 'Recipient Count
     Public Property ErrTbl As DataTable
@@ -307,9 +307,9 @@ Public Class cMailer
         NewRow.Item("Status") = Result
         NewRow.Item("Result") = "Fail"
         Try
-            ' The logged body prefers the HTML with images copied locally, then the passed Body,
-            ' then the message body, then an empty string.
-            NewRow.Item("Body") = UploadImagesLocal(MailMessage.Body)
+            ' The logged body is the mail's own (the passed Body, else the message body) with its
+            ' images copied locally; failing that, the passed Body, the message body, or "".
+            NewRow.Item("Body") = UploadImagesLocal(If(Body <> "", Body, MailMessage.Body))
         Catch ex As Exception
             If Body <> "" Then
                 NewRow.Item("Body") = Body
@@ -346,7 +346,7 @@ Public Class cMailer
         End Try
     End Sub
 
-    Public Sub AddSuccess(Subject As String, ByVal Name As String, ByVal Email As String)
+    Public Sub AddSuccess(Subject As String, ByVal Name As String, ByVal Email As String, ByVal Body As String)
         Dim NewRow As DataRow = ResTbl.NewRow
 
         NewRow.Item("Subject") = Subject
@@ -356,9 +356,9 @@ Public Class cMailer
 
         NewRow.Item("Result") = "Success"
         Try
-            NewRow.Item("Body") = UploadImagesLocal(MailMessage.Body)
+            NewRow.Item("Body") = UploadImagesLocal(Body)
         Catch ex As Exception
-            NewRow.Item("Body") = MailMessage.Body
+            NewRow.Item("Body") = Body
         End Try
 
         Try
@@ -540,10 +540,11 @@ Public Class cMailer
 
         Dim UserState As New Collection
         Dim Client As SmtpClient = GetMailer()
-        ' VB Collections are 1-based: item 1 is the recipient and item 2 is the source row.
-        ' SendComplete reads them back in that order.
+        ' VB Collections are 1-based: item 1 is the recipient, item 2 the source row and item 3
+        ' the message. SendComplete reads them back in that order.
         UserState.Add(Recip)
         UserState.Add(R)
+        UserState.Add(MailMessage)
 
         ' The handler is attached before the send starts: attached after it, a send that ends at
         ' once (a refused connection) finished unseen and the run waited for it for ever.
@@ -559,11 +560,13 @@ Public Class cMailer
         SyncLock Me
         Dim recipient As Mail.MailAddress
         Dim R As DataRow
+        Dim Message As MailMessage = Nothing
         Try
             Dim ClientUserState As Object = e.UserState
-            ' The recipient is read from the user state because Recip may already point at a later
-            ' message.
+            ' The recipient and the message are read from the user state because Recip and
+            ' MailMessage may already point at a later message.
             recipient = CType(ClientUserState(1), System.Net.Mail.MailAddress)
+            Message = CType(ClientUserState(3), MailMessage)
         Catch ex As Exception
 
         End Try
@@ -577,7 +580,7 @@ Public Class cMailer
         Try
             If e.Cancelled Then
                 iFail += 1
-                AddError(MailMessage.Subject, recipient.DisplayName.ToString, recipient.Address.ToString, "Cancelled", MailMessage.Body, R)
+                AddError(Message.Subject, recipient.DisplayName.ToString, recipient.Address.ToString, "Cancelled", Message.Body, R)
                 GoTo b
             End If
         Catch ex As Exception
@@ -587,7 +590,7 @@ Public Class cMailer
         Try
             If Not (e.Error Is Nothing) Then
                 iFail += 1
-                AddError(MailMessage.Subject, recipient.DisplayName.ToString, recipient.Address.ToString, e.Error.Message, MailMessage.Body, R)
+                AddError(Message.Subject, recipient.DisplayName.ToString, recipient.Address.ToString, e.Error.Message, Message.Body, R)
                 GoTo b
             End If
         Catch ex As Exception
@@ -596,7 +599,7 @@ Public Class cMailer
 
         ' Reached only when the send was neither cancelled nor failed.
         iSuccess += 1
-        AddSuccess(MailMessage.Subject, recipient.DisplayName.ToString, recipient.Address.ToString)
+        AddSuccess(Message.Subject, recipient.DisplayName.ToString, recipient.Address.ToString, Message.Body)
 b:
         ' Uses >= so the log is still written if counts go past the built total.
         If MailsProcessed() >= iMailCount Then

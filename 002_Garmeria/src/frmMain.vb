@@ -55,7 +55,7 @@ Partial Public Class frmMain
     Private _OutlookFolders As DataTable
     Private _SelectMailingList As String
     Private _Outlook As Object
-    Private _Importance As Integer
+    Private _Importance As Integer = 1
     Private _Sendmail As cCreateEmails
     Private _Activated As Boolean
     Private _Images As Collection
@@ -223,14 +223,24 @@ Partial Public Class frmMain
     ''' act on that thread.
     ''' </summary>
     Public Sub CreateEmails(ByVal Preview As Boolean)
+        ' Send and Preview need rows (EnableSend): without them no run starts.
+        If Contacts Is Nothing OrElse dgContacts.RowCount = 0 Then
+            btnSend.Text = "Send"
+            btnPause.Enabled = False
+            MsgBox("Please load the recipients first", MsgBoxStyle.Information)
+            Exit Sub
+        End If
         SendMail = New cCreateEmails(Me)
         Dim Body As String
 
         If radHTML.Checked Then
             Body = ConvertToHTML(RichTextBox1.Rtf)
             If chkEmbed.Checked Then
-                Body = EmbedImages(Body)
-                SendMail.Images = Me.Images
+                ' Outlook embeds its own images (cCreateEmails.EmbedImagesOutlook) from the src.
+                If My.Settings.DeliveryMethod = "SMTP" Then
+                    Body = EmbedImages(Body)
+                    SendMail.Images = Me.Images
+                End If
             Else
                 Body = UploadImages(Body)
             End If

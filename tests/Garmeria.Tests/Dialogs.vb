@@ -47,6 +47,11 @@ Public Module Dialogs
         Return True
     End Function
 
+    ''' <summary>The text of a message box (Mono's MessageBoxForm), or Nothing for another form.</summary>
+    Public Function MessageText(ByVal f As Form) As String
+        Return f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)
+    End Function
+
     ''' <summary>The control of that name anywhere on the form.</summary>
     Public Function Find(Of T As Control)(ByVal f As Form, ByVal name As String) As T
         Return CType(f.Controls.Find(name, True).First(), T)

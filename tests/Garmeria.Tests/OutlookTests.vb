@@ -69,6 +69,31 @@ Public Class OutlookTests
         Assert.Single(sent, Function(m) m.Contains("To: ann@example.test") AndAlso m.Contains("Dear Ann"))
         Assert.Single(sent, Function(m) m.Contains("To: mei@example.test") AndAlso m.Contains("Dear Mei"))
         Assert.Equal({"bob@example.test", "Email Blocked"}, {errors.Rows(0)("Email"), errors.Rows(0)("Result")})
+        Assert.All(sent, Sub(m) Assert.DoesNotContain("Importance: low", m))
+    End Sub
+
+    <Fact>
+    Public Sub G12_EmbeddedImagesGoOutAsCidPartsOfTheOutlookMail()
+        Main.radHTML.Checked = True
+        Main.chkEmbed.Checked = True
+        Send()
+        ' The form leaves the images to the Outlook run's own embedding: no SMTP cid rewrite first.
+        Assert.Null(Main.Images)
+        Assert.Equal(3, Mails("Sent").Length)
+
+        ' Mono's RichTextBox holds no pictures: a body with one goes to a run set up as the form does.
+        Dim images As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "images")).FullName
+        File.WriteAllBytes(Path.Combine(images, "logo.png"), {137, 80, 78, 71})
+        Dim run As New cCreateEmails(Main) With {.Subject = "Logo", .Body = "<p>Hi <img src=""logo.png""></p>", .EmailFormat = cCreateEmails.eEmailFormat.HTML,
+            .Contacts = Main.Contacts, .EmailField = "Email1Address", .NameField = "FullName", .bStatic = True, .EmbedImages = True,
+            .Attachments = New Collection, .Importance = Main.Importance, .Max = 100, .StartStop = cCreateEmails.eStartStop.Start}
+        WithDialogs(Sub() run.CreateEmails())
+        Dim logo = Mails("Sent").Where(Function(m) m.Contains("Subject: Logo")).ToArray()
+        Assert.Equal(3, logo.Length)
+        Assert.All(logo, Sub(m)
+                             Assert.Contains("src=""cid:logo""", m)
+                             Assert.Contains("Content-Id: <logo>", m)
+                         End Sub)
     End Sub
 
     <Fact>

@@ -76,27 +76,70 @@ Public Class SendTests
         End Using
     End Sub
 
+    ''' <summary>The rows of the newest results log.</summary>
+    Private Shared Function LogRows() As DataRow()
+        Dim log As New DataSet
+        log.ReadXml(Directory.GetFiles(GetLogPath(), "*.log").Max())
+        Return log.Tables(0).Rows.Cast(Of DataRow).ToArray()
+    End Function
+
     <Fact>
-    Public Sub G11_ABlockedAddressIsAFailureListedInTheErrors()
+    Public Sub G11_BlockedAndInvalidAddressesAreFailuresCountedOnceAndEachLogRowHasItsOwnMail()
         Using b As New frmBlocked
             b.AddEmail("dan@example.com")
             b.SaveFile()
         End Using
-        Using smtp As New SmtpListener, f As frmMain = Mailing("ann@example.com", "dan@example.com", "cy@example.com")
+        Using smtp As New SmtpListener, f As frmMain = Mailing("ann@example.com", "dan@example.com", "cy@example.com", "no-address")
             UseServer(smtp)
-            Dim errors As DataTable = Nothing, full As DataTable = Nothing
+            If Directory.Exists(GetLogPath()) Then Directory.Delete(GetLogPath(), True)
+            Dim errors As DataTable = Nothing, full As DataTable = Nothing, result As String = Nothing
             Dim seen = Run(f, f.btnSend, Sub(d)
                                              If TypeOf d Is frmErrors Then
                                                  errors = CType(CType(d, frmErrors).dgErrs.DataSource, DataTable)
                                                  full = CType(d, frmErrors).FullData
                                              End If
+                                             If result Is Nothing Then result = MessageText(d)
                                          End Sub)
 
             Assert.Equal({"ann@example.com", "cy@example.com"}, smtp.Messages.Select(Function(m) m.Recipients.Single()).OrderBy(Function(s) s))
+            Assert.Equal("2 emails sent successfully" & vbCrLf & "2 emails failed", result)
             Assert.Contains("Failed Emails", seen)
-            Assert.Equal("dan@example.com", errors.Rows.Cast(Of DataRow).Single()("Email"))
-            Assert.Equal("Email Blocked", errors.Rows(0)("Result"))
-            Assert.Equal("dan", full.Rows.Cast(Of DataRow).Single()("Name"))
+            Assert.Equal({"dan@example.com", "no-address"}, errors.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Email"))).OrderBy(Function(s) s))
+            Assert.Equal("Email Blocked", errors.Select("Email = 'dan@example.com'").Single()("Result"))
+            Assert.Equal({"dan", "no-address"}, full.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Name"))).OrderBy(Function(s) s))
+            ' Each row of the results log holds the mail of its own contact.
+            Assert.Equal(4, LogRows().Length)
+            Assert.All(LogRows(), Sub(r) Assert.Contains("Dear " & CStr(r("Email")).Split("@"c)(0) & ", hello.", CStr(r("Body"))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub G11_ARunWhoseContactsAreAllRefusedAtTheStaticPromptEndsAndLogsThem()
+        Using smtp As New SmtpListener, f As frmMain = Mailing("ann@example.com", "bob@example.com")
+            UseServer(smtp)
+            If Directory.Exists(GetLogPath()) Then Directory.Delete(GetLogPath(), True)
+            f.RichTextBox1.Text = "Hello all."
+            Run(f, f.btnSend, Sub(d) If TypeOf d Is frmMsgbox Then CType(d, frmMsgbox).btnNoAll.PerformClick())
+
+            Assert.Empty(smtp.Messages)
+            Assert.Equal({"Fail", "Fail"}, LogRows().Select(Function(r) r("Result")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub G11_SendWithoutRecipientsSaysSoAndStartsNoRun()
+        Using smtp As New SmtpListener, f As New frmMain
+            f.Show()
+            f.TabControl1.SelectedIndex = 1
+            UseServer(smtp)
+            f.CheckSettings()
+            Dim said As String = Nothing
+            WithDialogs(Sub() f.btnSend.PerformClick(), Sub(d) said = MessageText(d))
+
+            Assert.Equal("Please load the recipients first", said)
+            Assert.Null(f.SendMail)
+            Assert.Equal("Send", f.btnSend.Text)
+            Assert.False(f.btnPause.Enabled)
         End Using
     End Sub
 

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Text.RegularExpressions
 
 ''' <summary>
@@ -34,7 +33,7 @@ Public Class WebServiceTests
             f.txtRegistration.Text = "ABCD-1234"
             Dim message As String = Nothing
             WithDialogs(Sub() f.btnRegister.PerformClick(),
-                        Sub(d) message = d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(d))
+                        Sub(d) message = MessageText(d))
             Assert.Equal("Product Activation failed.", message)
             Assert.False(main.Activated)
             Assert.True(main.ActivateProductToolStripMenuItem.Enabled)
@@ -43,17 +42,18 @@ Public Class WebServiceTests
     End Sub
 
     <Fact>
-    Public Sub G19_UploadImages_StoresTheImageOnTheHostAndLinksItThere()
+    Public Sub G19_UploadImages_StoresEachImageOnTheHostUnderANameOfItsOwnAndLinksItThere()
         Dim images As String = Path.Combine(Path.GetTempPath(), "images")
         Directory.CreateDirectory(images)
-        File.Delete(Path.Combine(images, GetUniqueImgName()))
-        Dim bytes() As Byte = Guid.NewGuid().ToByteArray()
-        File.WriteAllBytes(Path.Combine(images, "logo.png"), bytes)
+        Dim logo() As Byte = Guid.NewGuid().ToByteArray(), photo() As Byte = Guid.NewGuid().ToByteArray()
+        File.WriteAllBytes(Path.Combine(images, "logo.png"), logo)
+        File.WriteAllBytes(Path.Combine(images, "photo.png"), photo)
         Using main As New frmMain
-            Dim html As String = main.UploadImages("<html><body><p>Hi</p><img src=""file:///C:/pics/logo.png""></body></html>")
-            Dim link As String = Regex.Match(html, "src=""([^""]+)""").Groups(1).Value
-            Assert.Equal(Garmeria.My.MySettings.Default.UploadURL & "upload\" & GetUniqueImgName(), link)
-            Assert.Equal(bytes, New Net.WebClient().DownloadData(link))
+            Dim html As String = main.UploadImages("<html><body><p>Hi</p><img src=""file:///C:/pics/logo.png""><img src=""photo.png""></body></html>")
+            Dim links() As String = Regex.Matches(html, "src=""([^""]+)""").Cast(Of Match).Select(Function(m) m.Groups(1).Value).ToArray()
+            Assert.All(links, Sub(l) Assert.StartsWith(Garmeria.My.MySettings.Default.UploadURL & "upload\", l))
+            Assert.Equal(logo, New Net.WebClient().DownloadData(links(0)))
+            Assert.Equal(photo, New Net.WebClient().DownloadData(links(1)))
         End Using
     End Sub
 
