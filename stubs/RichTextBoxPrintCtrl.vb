@@ -10,7 +10,10 @@ Namespace RichTextBoxPrintCtrl.RichTextBoxPrintCtrl
         Public Function Print(ByVal charFrom As Integer, ByVal charTo As Integer, ByVal e As PrintPageEventArgs) As Integer
             If charFrom >= charTo Then Return charTo
             Dim text As String = Me.Text.Substring(charFrom, charTo - charFrom)
-            Dim bounds As RectangleF = e.MarginBounds
+            ' MarginBounds come in hundredths of an inch, and Mono's printer Graphics draws in points
+            ' whatever its PageUnit: the text is measured and drawn in points, inside bounds in points.
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            Dim bounds As New RectangleF(e.MarginBounds.X * 0.72F, e.MarginBounds.Y * 0.72F, e.MarginBounds.Width * 0.72F, e.MarginBounds.Height * 0.72F)
             Dim fitted, lines As Integer
             Using format As New StringFormat(StringFormatFlags.LineLimit)
                 e.Graphics.MeasureString(text, Me.Font, bounds.Size, format, fitted, lines)

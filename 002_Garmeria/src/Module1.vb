@@ -201,9 +201,9 @@ Module Module1
     End Function
 
     Public Function GetPath(ByVal FileName As String) As String
-        ' The last "\" or "/" ends the folder (a dialog under Mono gives "/" paths); with neither,
-        ' Substring throws.
-        GetPath = FileName.Substring(0, Math.Max(FileName.LastIndexOf("\"), FileName.LastIndexOf("/")))
+        ' The last "\" or "/" ends the folder (a dialog under Mono gives "/" paths); a bare file
+        ' name has neither and no folder: "".
+        GetPath = FileName.Substring(0, Math.Max(0, Math.Max(FileName.LastIndexOf("\"), FileName.LastIndexOf("/"))))
     End Function
 
     Public Function GetUserSetting(ByVal strSetting As String) As String

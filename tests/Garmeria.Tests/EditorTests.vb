@@ -73,23 +73,30 @@ Public Class EditorTests
 
     ''' <summary>
     ''' No printer here, so PrintDocument.Print throws before the first page: the test raises
-    ''' BeginPrint and PrintPage on a bitmap's Graphics as PrintDocument does, page after page.
+    ''' BeginPrint and PrintPage as PrintDocument does, page after page, on a letter page that like
+    ''' Mono's printer Graphics draws in points (a 72 dpi bitmap) while its margins come in
+    ''' hundredths of an inch. Ink outside the margins is text fitted past the page's edge: lost.
     ''' </summary>
     <Fact>
-    Public Sub G4_PrintPageDrawsTheTextAndAsksForMorePages()
-        Using f As New frmMain, page As New Bitmap(850, 1100), g As Graphics = Graphics.FromImage(page)
-            f.Show()
-            f.RichTextBox1.Text = String.Join(vbLf, Enumerable.Range(1, 200).Select(Function(i) "Line " & i))
-            Raise(f.PrintDocument1, "OnBeginPrint", New PrintEventArgs)
-            Dim pages As Integer, args As PrintPageEventArgs
-            Do
-                g.Clear(Color.White)
-                args = New PrintPageEventArgs(g, New Rectangle(100, 100, 650, 900), New Rectangle(0, 0, 850, 1100), Nothing)
-                Raise(f.PrintDocument1, "OnPrintPage", args)
-                pages += 1
-            Loop While args.HasMorePages AndAlso pages < 50
-            Assert.InRange(pages, 2, 49)
-            Assert.Contains(Enumerable.Range(100, 100).SelectMany(Function(x) Enumerable.Range(100, 40).Select(Function(y) page.GetPixel(x, y))), Function(c) c.R < 128)
+    Public Sub G4_PrintPageDrawsEveryLineInsideTheMarginsPageAfterPage()
+        Using f As New frmMain, page As New Bitmap(612, 792)
+            page.SetResolution(72, 72) ' before the Graphics: it takes the dpi it is made with
+            Using g As Graphics = Graphics.FromImage(page)
+                f.Show()
+                f.RichTextBox1.Text = String.Join(vbLf, Enumerable.Range(1, 92).Select(Function(i) "Line " & i & " of the letter, long enough that it has to wrap somewhere near the right margin"))
+                Raise(f.PrintDocument1, "OnBeginPrint", New PrintEventArgs)
+                Dim pages As Integer, args As PrintPageEventArgs, margins As New Rectangle(72, 72, 468, 648)
+                Do
+                    g.Clear(Color.White)
+                    args = New PrintPageEventArgs(g, New Rectangle(100, 100, 650, 900), New Rectangle(0, 0, 850, 1100), Nothing)
+                    Raise(f.PrintDocument1, "OnPrintPage", args)
+                    pages += 1
+                    Dim ink = Enumerable.Range(0, 612).SelectMany(Function(x) Enumerable.Range(0, 792).Where(Function(y) page.GetPixel(x, y).R < 128).Select(Function(y) New Point(x, y))).ToList()
+                    Assert.True(ink.All(AddressOf margins.Contains), "page " & pages & ": text outside the margins, at " & ink.FirstOrDefault(Function(p) Not margins.Contains(p)).ToString())
+                    Assert.Contains(ink, Function(p) p.X < 120 AndAlso p.Y < 100)
+                Loop While args.HasMorePages AndAlso pages < 50
+                Assert.InRange(pages, 2, 49)
+            End Using
         End Using
     End Sub
 
@@ -111,10 +118,11 @@ Public Class EditorTests
 
     <Fact>
     Public Sub G5_ImportHtmlPutsItsTextAndBoldWordInTheEditor()
-        Dim path As String = TempFile("offer.html", Offer)
+        ' The template's image sits beside it: its src is the bare file name.
+        Dim path As String = TempFile("offer.html", Offer.Replace("<body>", "<body><p><img src=""logo.png""></p>"))
         Using f As New frmMain
             f.Show()
-            WithDialogs(Sub() f.ImportToolStripMenuItem.PerformClick(), Sub(d) TypeFileName(d, path))
+            WithDialogs(Sub() f.ImportToolStripMenuItem.PerformClick(), Sub(d) If d.Controls.OfType(Of ComboBox).Any() Then TypeFileName(d, path))
             AssertOffer(f.RichTextBox1)
         End Using
     End Sub
