@@ -197,7 +197,7 @@ Public Class frmCols
             Dim s As DataGridViewRow
             For Each s In dgColumns.SelectedRows
                 Try
-                    dgColumns.Rows.RemoveAt(s.Index)
+                    Columns.Rows.Remove(CType(s.DataBoundItem, DataRowView).Row)
                 Catch ex As Exception
 
                 End Try

@@ -463,7 +463,7 @@ Public Class frmMailing
                 For Each Row In dgContacts.SelectedRows
 
                     Try
-                        dgContacts.Rows.RemoveAt(Row.Index)
+                        Contacts.Rows.Remove(CType(Row.DataBoundItem, DataRowView).Row)
                         Cnt = Cnt + 1
                     Catch ex As Exception
 

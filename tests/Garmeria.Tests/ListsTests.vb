@@ -46,9 +46,9 @@ Public Class ListsTests
     End Sub
 
     <Fact>
-    Public Sub G16_MailingListGetsContactsAndAColumnIsExportedAndPurged()
+    Public Sub G16_MailingListContactsAndColumnsAreAddedRemovedExportedAndPurged()
         Clean()
-        Dim answers As New Queue(Of String)({"Clients", "carl@three.org", "dora@four.com"})
+        Dim answers As New Queue(Of String)({"Clients", "carl@three.org", "dora@four.com", "zoe@five.net"})
         Dim prompt = Sub(i As Form) i.Controls.OfType(Of TextBox).First().Text = answers.Dequeue()
         Dim csv As String = "", left() As String
         Using m As New frmMain
@@ -60,14 +60,21 @@ Public Class ListsTests
                             ml.btnEdit.PerformClick()
                             WithDialogs(Sub() ml.btnAddContact.PerformClick(), prompt)
                             WithDialogs(Sub() ml.btnAddContact.PerformClick(), prompt)
+                            WithDialogs(Sub() ml.btnAddContact.PerformClick(), prompt)
+                            ml.dgContacts.ClearSelection()
+                            ml.dgContacts.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("Email Address").Value = "zoe@five.net").Selected = True
+                            WithDialogs(Sub() ml.btnRemoveContact.PerformClick())
                             WithDialogs(Sub() ml.btnEditColumns.PerformClick(),
                                         Sub(c)
-                                            ' Renames Phone as the user does: edits the cell, leaves it, saves.
+                                            ' Renames Phone as the user does (edits the cell, leaves it), removes Job Title, saves.
                                             Dim g = Find(Of DataGridView)(c, "dgColumns")
                                             g.CurrentCell = g.Rows(4).Cells(0)
                                             g.BeginEdit(True)
                                             g.EditingControl.Text = "Telephone"
                                             g.CurrentCell = g.Rows(0).Cells(0)
+                                            g.ClearSelection()
+                                            g.Rows(2).Selected = True
+                                            CType(c, frmCols).btnRemove.PerformClick()
                                             CType(c, frmCols).btnSave.PerformClick()
                                         End Sub)
                             ml.btnEdit.PerformClick()
@@ -80,9 +87,9 @@ Public Class ListsTests
                             left = ml.Contacts.Rows.Cast(Of DataRow).Select(Function(r) r("Email Address").ToString).ToArray()
                         End Sub)
         End Using
-        Assert.Equal("Name,Company Name,Job Title,Email Address,Telephone" & vbNewLine &
-                     """"","""","""",""dora@four.com"",""""" & vbNewLine &
-                     """"","""","""",""carl@three.org"",""""" & vbNewLine, csv)
+        Assert.Equal("Name,Company Name,Email Address,Telephone" & vbNewLine &
+                     """"","""",""dora@four.com"",""""" & vbNewLine &
+                     """"","""",""carl@three.org"",""""" & vbNewLine, csv)
         Assert.Equal({"carl@three.org"}, left)
     End Sub
 
