@@ -1,16 +1,19 @@
 ' Stand-in for the outside POP3 component (POP3Client and EMail) with just the members the program
 ' calls; the POP3 session is handed on to MailKit's Pop3Client. RemoteServerAddress may name a
-' port ("host:port"); without one, port 110 is used.
+' port ("host:port"); without one, port 110 is used. The UID list is read once, at Login: message
+' numbers keep to it for the session, while a UIDL after a DELE leaves the deleted message out.
 Public Class POP3Client
     Public RemoteServerAddress, UserName, Password As String
     Public IncreaseNetworkCompatible As Boolean
     Private ReadOnly Client As New MailKit.Net.Pop3.Pop3Client
+    Private Uids As IList(Of String)
 
     Public Function Login() As Boolean
         Try
             Dim parts() As String = RemoteServerAddress.Split(":"c)
             Client.Connect(parts(0), If(parts.Length > 1, CInt(parts(1)), 110), MailKit.Security.SecureSocketOptions.None)
             Client.Authenticate(UserName, Password)
+            Uids = Client.GetMessageUids()
             Return True
         Catch ex As Exception
             Return False
@@ -20,20 +23,19 @@ Public Class POP3Client
     ''' <summary>Headers of every message on the server; Body and Attachments come with RetrieveMail.</summary>
     Public Function GetMailList(ByVal HeadersOnly As Boolean) As List(Of EMail)
         Dim list As New List(Of EMail)
-        Dim uids As IList(Of String) = Client.GetMessageUids()
         For i As Integer = 0 To Client.Count - 1
-            list.Add(New EMail(Client.GetMessage(i), uids(i)))
+            list.Add(New EMail(Client.GetMessage(i), Uids(i)))
         Next
         Return list
     End Function
 
     Public Function RetrieveMail(ByVal UniqueID As String) As EMail
-        Dim index As Integer = Client.GetMessageUids().IndexOf(UniqueID)
+        Dim index As Integer = Uids.IndexOf(UniqueID)
         Return New EMail(Client.GetMessage(index), UniqueID)
     End Function
 
     Public Sub DeleteMail(ByVal UniqueID As String)
-        Client.DeleteMessage(Client.GetMessageUids().IndexOf(UniqueID))
+        Client.DeleteMessage(Uids.IndexOf(UniqueID))
     End Sub
 
     Public Sub Quit()

@@ -99,6 +99,7 @@ Public Class cBounces
                 Mailreceiver = New POP3Client
 
                 Mailreceiver.RemoteServerAddress = My.MySettings.Default.POPServer
+                If Val(My.MySettings.Default.POPPort) > 0 Then Mailreceiver.RemoteServerAddress &= ":" & Val(My.MySettings.Default.POPPort)
                 Mailreceiver.UserName = My.MySettings.Default.POPUser
                 Mailreceiver.Password = My.MySettings.Default.POPPass
                 Mailreceiver.IncreaseNetworkCompatible = True

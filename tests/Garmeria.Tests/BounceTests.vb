@@ -10,7 +10,8 @@ Public Class BounceTests
         WebServiceTests.UseAppConfig()
         With Garmeria.My.MySettings.Default
             .RetrievalMethod = "POP3"
-            .POPServer = "127.0.0.1:1110"
+            .POPServer = "127.0.0.1"
+            .POPPort = "1110"
             .POPUser = "bounces"
             .POPPass = "secret"
             .AutoRemoveFromServer = False
@@ -69,6 +70,21 @@ Public Class BounceTests
     End Sub
 
     Private Shared ReadOnly ServiceMailbox As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "ServiceHost", "mailbox", "bounces")
+
+    <Fact>
+    Public Sub G17_RemoveFromServerDeletesTheMailFound()
+        ' Copies of the sample mails go to a mailbox of their own, so "bounces" keeps its mail. The
+        ' host's fileupload service stores under files/<Path> beside it, wherever it was started
+        ' from, so ../mailbox/removal is the POP3 mailbox "removal".
+        Dim upload As New FileUploadSvc.FileUpload
+        For Each f As String In Directory.GetFiles(ServiceMailbox)
+            upload.UploadFile(File.ReadAllBytes(f), Path.GetFileName(f), "../mailbox/removal")
+        Next
+        Garmeria.My.MySettings.Default.POPUser = "removal"
+        Garmeria.My.MySettings.Default.AutoRemoveFromServer = True
+        Assert.Equal(4, Retrieve().BounceBacks.Rows.Count)
+        Assert.Equal(0, Retrieve().BounceBacks.Rows.Count)
+    End Sub
 
     <Fact>
     Public Sub G17_BounceBacksDialogListsWhatItFindsAndClearsBusyBounceOnClose()
