@@ -73,12 +73,11 @@ Public Class BounceTests
 
     <Fact>
     Public Sub G17_RemoveFromServerDeletesTheMailFound()
-        ' Copies of the sample mails go to a mailbox of their own, so "bounces" keeps its mail. The
-        ' host's fileupload service stores under files/<Path> beside it, wherever it was started
-        ' from, so ../mailbox/removal is the POP3 mailbox "removal".
-        Dim upload As New FileUploadSvc.FileUpload
+        ' Copies of the sample mails go to a mailbox of their own, so "bounces" keeps its mail: the
+        ' host that stubs/start-services.sh starts from this tree serves the mailboxes beside it.
+        Dim removal As String = Directory.CreateDirectory(Path.Combine(ServiceMailbox, "..", "..", "bin", "Debug", "net48", "mailbox", "removal")).FullName
         For Each f As String In Directory.GetFiles(ServiceMailbox)
-            upload.UploadFile(File.ReadAllBytes(f), Path.GetFileName(f), "../mailbox/removal")
+            File.Copy(f, Path.Combine(removal, Path.GetFileName(f)), True)
         Next
         Garmeria.My.MySettings.Default.POPUser = "removal"
         Garmeria.My.MySettings.Default.AutoRemoveFromServer = True
