@@ -584,7 +584,7 @@ Module Module1
     End Function
 
     Public Function GetOutlookContactsTable() As DataTable
-        Dim RetVal As New DataTable
+        Dim RetVal As New DataTable("Contacts")
         ' Columns.Add with only a name creates String columns. The names match Outlook ContactItem
         ' property names.
         RetVal.Columns.Add("Birthday")

@@ -488,7 +488,15 @@ Public Class cDataReader
                     If ODBCConn Is Nothing Or ODBCConn.State <> System.Data.ConnectionState.Open Then
                         Try : ODBCConn.Open() : Catch ex As Exception : Return Nothing : End Try
                     End If
-                    dtXls = ODBCConn.GetSchema("Tables")
+                    Try
+                        dtXls = ODBCConn.GetSchema("Tables")
+                    Catch ex As Exception
+                        ' Mono's System.Data has no ODBC metadata, so the current database's
+                        ' tables are read from INFORMATION_SCHEMA through the same connection.
+                        dtXls = New DataTable
+                        Dim da As New OdbcDataAdapter("SELECT TABLE_NAME, TABLE_TYPE FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_SCHEMA = DATABASE()", ODBCConn)
+                        da.Fill(dtXls)
+                    End Try
             End Select
 
             If dtXls Is Nothing Then

@@ -146,6 +146,9 @@ Partial Public Class frmMain
     Public Sub LoadRecipients(Optional ByVal Table As String = "", Optional ByVal SQL As String = "")
         Dim dt As DataTable
 
+        ' A grid scrolled sideways keeps its scrolled first column through Columns.Clear on Mono and
+        ' then fails painting, so a cell of the first shown column is made current, scrolling back.
+        If dgContacts.RowCount > 0 Then dgContacts.CurrentCell = dgContacts.Rows(0).Cells(dgContacts.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DisplayIndex = 0).Index)
         dgContacts.Columns.Clear()
         cboEmail.Items.Clear()
         cboName.Items.Clear()

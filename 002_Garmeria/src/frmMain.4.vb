@@ -481,16 +481,16 @@ Partial Public Class frmMain
 
     Private Sub FilterTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FilterTimer.Tick
         Dim filter As String
-        If txtFilter.Text <> "" Then
+        If txtFilter.Text <> "" And Contacts IsNot Nothing Then
             ' Only string columns are searched. Quotes are doubled for the DataView expression.
             ' For example, text o'b with "begins with" selected and columns Name and Email gives
-            ' "Name LIKE 'o''b%' OR Email LIKE 'o''b%' " once the trailing OR is cut.
+            ' "[Name] LIKE 'o''b%' OR [Email] LIKE 'o''b%' " once the trailing OR is cut.
             For Each Col As Data.DataColumn In Contacts.Columns
                 If Col.DataType Is System.Type.GetType("System.String") Then
                     If radBegin.Checked Then
-                        filter = filter & Col.ColumnName & " LIKE '" & txtFilter.Text.Replace("'", "''") & "%' OR "
+                        filter = filter & "[" & Col.ColumnName & "] LIKE '" & txtFilter.Text.Replace("'", "''") & "%' OR "
                     Else
-                        filter = filter & Col.ColumnName & " LIKE '%" & txtFilter.Text.Replace("'", "''") & "%' OR "
+                        filter = filter & "[" & Col.ColumnName & "] LIKE '%" & txtFilter.Text.Replace("'", "''") & "%' OR "
                     End If
                 End If
             Next

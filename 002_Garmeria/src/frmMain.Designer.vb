@@ -268,7 +268,7 @@ Partial Class frmMain
         Me.grpData.Controls.AddRange(New System.Windows.Forms.Control() {Me.radExcel, Me.picExcel, Me.radDatabase, Me.picDB, Me.radMailing, Me.picMailing, Me.radOutlook, Me.picOutlook, Me.txtDataFile, Me.btnBrowse, Me.lstTable, Me.btnChange, Me.btnSelTable})
         Me.grpData.Location = New System.Drawing.Point(6, 6)
         Me.grpData.Name = "grpData"
-        Me.grpData.Size = New System.Drawing.Size(700, 80)
+        Me.grpData.Size = New System.Drawing.Size(500, 80)
         Me.grpData.Text = "Recipients"
         Me.radExcel.Location = New System.Drawing.Point(10, 18)
         Me.radExcel.Size = New System.Drawing.Size(90, 20)
@@ -322,22 +322,22 @@ Partial Class frmMain
         'grpFilter
         '
         Me.grpFilter.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label5, Me.txtFilter, Me.radBegin, Me.radContains})
-        Me.grpFilter.Location = New System.Drawing.Point(6, 90)
+        Me.grpFilter.Location = New System.Drawing.Point(512, 6)
         Me.grpFilter.Name = "grpFilter"
-        Me.grpFilter.Size = New System.Drawing.Size(700, 45)
+        Me.grpFilter.Size = New System.Drawing.Size(229, 80)
         Me.grpFilter.Text = "Filter"
         Me.Label5.AutoSize = True
         Me.Label5.Location = New System.Drawing.Point(10, 20)
         Me.Label5.Text = "Text:"
         Me.txtFilter.Location = New System.Drawing.Point(50, 17)
         Me.txtFilter.Name = "txtFilter"
-        Me.txtFilter.Size = New System.Drawing.Size(250, 20)
+        Me.txtFilter.Size = New System.Drawing.Size(160, 20)
         Me.radBegin.Checked = True
-        Me.radBegin.Location = New System.Drawing.Point(310, 17)
+        Me.radBegin.Location = New System.Drawing.Point(10, 48)
         Me.radBegin.Name = "radBegin"
         Me.radBegin.Size = New System.Drawing.Size(100, 20)
         Me.radBegin.Text = "Begins with"
-        Me.radContains.Location = New System.Drawing.Point(410, 17)
+        Me.radContains.Location = New System.Drawing.Point(110, 48)
         Me.radContains.Name = "radContains"
         Me.radContains.Size = New System.Drawing.Size(100, 20)
         Me.radContains.Text = "Contains"
@@ -345,7 +345,7 @@ Partial Class frmMain
         'dgContacts
         '
         Me.dgContacts.AllowUserToAddRows = False
-        Me.dgContacts.Location = New System.Drawing.Point(6, 140)
+        Me.dgContacts.Location = New System.Drawing.Point(6, 90)
         Me.dgContacts.Name = "dgContacts"
         Me.dgContacts.Size = New System.Drawing.Size(700, 250)
         '

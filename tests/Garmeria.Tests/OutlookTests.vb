@@ -1,6 +1,7 @@
 ''' <summary>
-''' G8 (Outlook contacts), G12 (send by Outlook, offline mode) and G13 (Outlook preview) against the
-''' Outlook stand-in, whose mailbox is a temporary folder holding a contacts file of three people.
+''' G8 (Outlook contacts), G10 (saved to a mailing list), G12 (send by Outlook, offline mode) and
+''' G13 (Outlook preview) against the Outlook stand-in, whose mailbox is a temporary folder holding
+''' a contacts file of three people.
 ''' The user picks the Outlook source, selects the folder and the e-mail column.
 ''' </summary>
 <Collection("Forms")>
@@ -50,6 +51,15 @@ Public Class OutlookTests
         Assert.Equal(Path.GetFileName(Store) & " - Friends", Main.lstTable.Text)
         Assert.Equal({"Ann Lee", "Bob Ray", "Cho, Mei"}, Main.Contacts.Rows.Cast(Of DataRow).Select(Function(r) r("FullName").ToString()).ToArray())
         Assert.True(Main.btnSend.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub G10_ContactsSavedAsAMailingListLoadBackWithTheirRows()
+        If Directory.Exists(GetMailingListPath) Then Directory.Delete(GetMailingListPath, True)
+        RecipientsTests.SaveTo(Main, "New Mailing List", "Friends")
+        Main.radMailing.Checked = True
+        Main.btnSelTable.PerformClick()
+        Assert.Equal({"ann@example.test", "bob@example.test", "mei@example.test"}, Main.Contacts.Rows.Cast(Of DataRow).Select(Function(r) r("Email1Address").ToString()).ToArray())
     End Sub
 
     <Fact>

@@ -37,25 +37,47 @@ Public Class RecipientsTests
     End Function
 
     <Fact>
-    Public Sub G8_DatabaseReadsATableAndSqlThroughTheDataLink()
-        Dim dr As New cDataReader
-        Dim seen = WithDialogs(Sub() dr.OpenDb(), Sub(f) Type(f, "Provider=MSDASQL.1;Data Source=garmeria"))
-        Assert.Equal({"Data Link Properties"}, seen)
-        Assert.Equal(cDataReader.eConnectionState.Open, dr.ConnectionState)
+    Public Sub G8_DatabaseListsItsTablesAndLoadsATableAndSqlThroughTheForm()
+        Using f = MainForm()
+            Dim seen = WithDialogs(Sub() f.radDatabase.Checked = True, Sub(d) Type(d, "Provider=MSDASQL.1;Data Source=garmeria"))
+            Assert.Equal({"Data Link Properties"}, seen)
+            Assert.Equal({"<SQL SELECT>", "contacts"}, f.lstTable.Items.Cast(Of Object).Select(Function(i) i.ToString).ToArray())
 
-        ' As LoadRecipients asks for a table picked in the list, and for SQL typed in frmSQL.
-        Dim t = dr.GetData("[contacts]", cDataReader.eQueryType.Table).Tables(0)
-        Assert.Equal({"Alice Archer", "Bob Baker", "Carol Alden"}, t.Rows.Cast(Of DataRow).Select(Function(r) r("Name").ToString).ToArray())
-        Dim q = dr.GetData("SELECT Email FROM contacts WHERE Name LIKE 'B%'", cDataReader.eQueryType.SQL).Tables(0)
-        Assert.Equal("bob@example.org", q.Rows.Cast(Of DataRow).Single()("Email"))
-        ' SQL the database rejects gives no data set, which LoadRecipients shows as an empty grid.
-        Assert.Null(dr.GetData("SELECT Nope FROM contacts", cDataReader.eQueryType.SQL))
+            f.lstTable.SelectedItem = "contacts"
+            f.btnSelTable.PerformClick()
+            Assert.Equal({"Alice Archer", "Bob Baker", "Carol Alden"}, Shown(f, "Name"))
+            Assert.Equal({"Email", "Name"}, {f.cboEmail.Text, f.cboName.Text})
+            ' The field boxes stay clear of the grid, so the user can reach them.
+            Assert.False(f.cboEmail.RectangleToScreen(f.cboEmail.ClientRectangle).IntersectsWith(f.dgContacts.RectangleToScreen(f.dgContacts.ClientRectangle)))
+
+            ' "<SQL SELECT>" asks for the statement in frmSQL.
+            f.lstTable.SelectedIndex = 0
+            WithDialogs(Sub() f.btnSelTable.PerformClick(), Sub(d) Find(Of TextBox)(d, "txtSQL").Text = "SELECT Email FROM contacts WHERE Name LIKE 'B%'")
+            Assert.Equal({"bob@example.org"}, Shown(f, "Email"))
+            ' SQL the database rejects loads nothing.
+            WithDialogs(Sub() f.btnSelTable.PerformClick(), Sub(d) Find(Of TextBox)(d, "txtSQL").Text = "SELECT Nope FROM contacts")
+            Assert.Empty(f.dgContacts.Rows)
+        End Using
     End Sub
 
     <Fact>
     Public Sub G9_FilterShowsRowsBeginningWithOrContainingTheText()
+        If IO.Directory.Exists(GetMailingListPath) Then IO.Directory.Delete(GetMailingListPath, True)
+        IO.Directory.CreateDirectory(GetMailingListPath)
+        ' A list with the spaced column names of the program's own lists.
+        Dim list As New DataTable("Contacts")
+        list.Columns.Add("Name") : list.Columns.Add("Company Name") : list.Columns.Add("Email Address")
+        list.Rows.Add("Alice Archer", "Acme", "alice@example.com")
+        list.Rows.Add("Bob Baker", "Bakery", "bob@example.org")
+        list.Rows.Add("Carol Alden", "Carol Co", "carol@example.net")
+        AddMailing(list, GetMailingListPath() & "Clients.lst")
         Using f = MainForm()
-            f.Contacts = People("Alice Archer", "alice@example.com", "Bob Baker", "bob@example.org", "Carol Alden", "carol@example.net")
+            ' Typed before any recipients are loaded: there is nothing to filter yet.
+            f.txtFilter.Text = "al"
+            Assert.True(WaitFor(Function() Not f.FilterTimer.Enabled))
+            f.txtFilter.Text = ""
+            f.radMailing.Checked = True
+            f.btnSelTable.PerformClick()
             f.txtFilter.Text = "al"
             Assert.True(WaitFor(Function() Shown(f, "Name").Length = 1))
             Assert.Equal({"Alice Archer"}, Shown(f, "Name"))
@@ -66,7 +88,7 @@ Public Class RecipientsTests
     End Sub
 
     ''' <summary>Clicks "Mailing list", picks the list (or "New Mailing List" and types name).</summary>
-    Private Shared Sub SaveTo(ByVal f As frmMain, ByVal pick As String, Optional ByVal name As String = "")
+    Friend Shared Sub SaveTo(ByVal f As frmMain, ByVal pick As String, Optional ByVal name As String = "")
         WithDialogs(Sub() f.btnMailing.PerformClick(),
                     Sub(d)
                         If TypeOf d Is frmSelectMailing Then
