@@ -224,7 +224,7 @@ Partial Public Class frmMain
     ''' </summary>
     Public Sub CreateEmails(ByVal Preview As Boolean)
         ' Send and Preview need rows (EnableSend): without them no run starts.
-        If Contacts Is Nothing OrElse dgContacts.RowCount = 0 Then
+        If dgContacts.RowCount = 0 Then
             btnSend.Text = "Send"
             btnPause.Enabled = False
             MsgBox("Please load the recipients first", MsgBoxStyle.Information)
