@@ -205,6 +205,7 @@ Public Class frmCols
             Next
         End If
         SaveChanges()
+        Dirty = True
     End Sub
 
 

@@ -168,6 +168,7 @@ Partial Public Class frmMain
 
     Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radExcel.CheckedChanged, radDatabase.CheckedChanged, radMailing.CheckedChanged, radOutlook.CheckedChanged
         Try
+            ScrollContactsBack()
             Contacts.Clear()
         Catch ex As Exception
 
@@ -178,6 +179,8 @@ Partial Public Class frmMain
         EnableSend()
 
         Try
+            ' The Outlook folders are bound to the list; the other sources fill its items.
+            lstTable.DataSource = Nothing
             lstTable.Items.Clear()
             lstTable.Text = ""
         Catch ex As Exception

@@ -146,15 +146,14 @@ Partial Public Class frmMain
     Public Sub LoadRecipients(Optional ByVal Table As String = "", Optional ByVal SQL As String = "")
         Dim dt As DataTable
 
-        ' A grid scrolled sideways keeps its scrolled first column through Columns.Clear on Mono and
-        ' then fails painting, so a cell of the first shown column is made current, scrolling back.
-        If dgContacts.RowCount > 0 Then dgContacts.CurrentCell = dgContacts.Rows(0).Cells(dgContacts.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DisplayIndex = 0).Index)
+        ScrollContactsBack()
         dgContacts.Columns.Clear()
         cboEmail.Items.Clear()
         cboName.Items.Clear()
 
         btnSend.Enabled = False
         btnPrev.Enabled = False
+        btnMailing.Enabled = False
         lblStatus.Text = "Loading data..."
         Cursor = Cursors.WaitCursor
         Refresh()
@@ -254,6 +253,16 @@ Partial Public Class frmMain
         Cursor = Cursors.Default
         Refresh()
         Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' A grid scrolled sideways keeps its scrolled first column through Columns.Clear on Mono and
+    ''' then fails painting, so a cell of the first shown column is made current, scrolling back.
+    ''' The filter is lifted first, so that a row is there to be made current.
+    ''' </summary>
+    Private Sub ScrollContactsBack()
+        If Contacts IsNot Nothing Then Contacts.DefaultView.RowFilter = ""
+        If dgContacts.RowCount > 0 Then dgContacts.CurrentCell = dgContacts.Rows(0).Cells(dgContacts.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DisplayIndex = 0).Index)
     End Sub
 
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click

@@ -17,7 +17,8 @@ Public Module Dialogs
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If before.Contains(f) OrElse handled.Contains(f) OrElse Not f.Visible Then Continue For
+                                   ' Mono can tick while it makes a form visible, before its Shown event: wait for Shown.
+                                   If before.Contains(f) OrElse handled.Contains(f) OrElse Not f.Visible OrElse Not Shown.GetValue(f) Then Continue For
                                    handled.Add(f)
                                    seen.Add(f.Text)
                                    If answer IsNot Nothing Then answer(f)
@@ -35,6 +36,8 @@ Public Module Dialogs
         End Try
         Return seen
     End Function
+
+    Private ReadOnly Shown As Reflection.FieldInfo = GetType(Form).GetField("shown_raised", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
 
     ''' <summary>Pumps messages until done() holds or the seconds run out.</summary>
     Public Function WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 20) As Boolean

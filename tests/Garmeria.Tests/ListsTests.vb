@@ -50,7 +50,7 @@ Public Class ListsTests
         Clean()
         Dim answers As New Queue(Of String)({"Clients", "carl@three.org", "dora@four.com", "zoe@five.net"})
         Dim prompt = Sub(i As Form) i.Controls.OfType(Of TextBox).First().Text = answers.Dequeue()
-        Dim csv As String = "", left() As String
+        Dim csv As String = "", asked As String = "", left() As String
         Using m As New frmMain
             m.Show()
             WithDialogs(Sub() m.MailingListsToolStripMenuItem.PerformClick(),
@@ -66,16 +66,18 @@ Public Class ListsTests
                             WithDialogs(Sub() ml.btnRemoveContact.PerformClick())
                             WithDialogs(Sub() ml.btnEditColumns.PerformClick(),
                                         Sub(c)
-                                            ' Renames Phone as the user does (edits the cell, leaves it), removes Job Title, saves.
+                                            ' Renames Phone as the user does (edits the cell, leaves it) and saves, then
+                                            ' removes Job Title and closes without Save, answering Yes to "Save changes?".
                                             Dim g = Find(Of DataGridView)(c, "dgColumns")
                                             g.CurrentCell = g.Rows(4).Cells(0)
                                             g.BeginEdit(True)
                                             g.EditingControl.Text = "Telephone"
                                             g.CurrentCell = g.Rows(0).Cells(0)
+                                            CType(c, frmCols).btnSave.PerformClick()
                                             g.ClearSelection()
                                             g.Rows(2).Selected = True
                                             CType(c, frmCols).btnRemove.PerformClick()
-                                            CType(c, frmCols).btnSave.PerformClick()
+                                            WithDialogs(Sub() c.Close(), Sub(q) asked = MessageText(q))
                                         End Sub)
                             ml.btnEdit.PerformClick()
                             ml.btnExport.PerformClick()
@@ -87,6 +89,7 @@ Public Class ListsTests
                             left = ml.Contacts.Rows.Cast(Of DataRow).Select(Function(r) r("Email Address").ToString).ToArray()
                         End Sub)
         End Using
+        Assert.Equal("Save changes?", asked)
         Assert.Equal("Name,Company Name,Email Address,Telephone" & vbNewLine &
                      """"","""",""dora@four.com"",""""" & vbNewLine &
                      """"","""",""carl@three.org"",""""" & vbNewLine, csv)

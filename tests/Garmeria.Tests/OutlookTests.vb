@@ -54,6 +54,15 @@ Public Class OutlookTests
     End Sub
 
     <Fact>
+    Public Sub G8_DatabaseAfterOutlookListsItsTablesAndLoadsOne()
+        WithDialogs(Sub() Main.radDatabase.Checked = True, Sub(d) RecipientsTests.Type(d, "Provider=MSDASQL.1;Data Source=garmeria"))
+        Assert.Equal({"<SQL SELECT>", "contacts"}, Main.lstTable.Items.Cast(Of Object).Select(Function(i) Main.lstTable.GetItemText(i)).ToArray())
+        Main.lstTable.SelectedItem = "contacts"
+        Main.btnSelTable.PerformClick()
+        Assert.Equal(3, Main.Contacts.Rows.Count)
+    End Sub
+
+    <Fact>
     Public Sub G10_ContactsSavedAsAMailingListLoadBackWithTheirRows()
         If Directory.Exists(GetMailingListPath) Then Directory.Delete(GetMailingListPath, True)
         RecipientsTests.SaveTo(Main, "New Mailing List", "Friends")

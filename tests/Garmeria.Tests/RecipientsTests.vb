@@ -6,7 +6,7 @@
 Public Class RecipientsTests
 
     ''' <summary>Types text into the dialog's one text box (the InputBox).</summary>
-    Private Shared Sub Type(ByVal f As Form, ByVal text As String)
+    Friend Shared Sub Type(ByVal f As Form, ByVal text As String)
         Dim boxes As New List(Of TextBox)
         Dim walk As Action(Of Control) = Sub(c)
                                              If TypeOf c Is TextBox Then boxes.Add(c)
@@ -54,9 +54,10 @@ Public Class RecipientsTests
             f.lstTable.SelectedIndex = 0
             WithDialogs(Sub() f.btnSelTable.PerformClick(), Sub(d) Find(Of TextBox)(d, "txtSQL").Text = "SELECT Email FROM contacts WHERE Name LIKE 'B%'")
             Assert.Equal({"bob@example.org"}, Shown(f, "Email"))
-            ' SQL the database rejects loads nothing.
+            ' SQL the database rejects loads nothing, and nothing is offered to save as a list.
             WithDialogs(Sub() f.btnSelTable.PerformClick(), Sub(d) Find(Of TextBox)(d, "txtSQL").Text = "SELECT Nope FROM contacts")
             Assert.Empty(f.dgContacts.Rows)
+            Assert.False(f.btnMailing.Enabled)
         End Using
     End Sub
 
