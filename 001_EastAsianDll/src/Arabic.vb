@@ -18,12 +18,12 @@ Module Arabic
         ' Returns a string from cp1256 bytes
         ' Convert non-ANSI chars
 
-        Dim index As Int16   'Index on ByteArray (0 to ByteArray.Length)
+        Dim index As Integer   'Index on ByteArray (0 to ByteArray.Length)
         ' Integer so that the 65536 correction below cannot overflow, as it would in Int16.
         Dim convCode As Integer
         cp1256ToString = ""
-        ' The body runs before the loop test, so the first read happens with no length check. An
-        ' empty array throws IndexOutOfRangeException and Nothing throws NullReferenceException.
+        ' The loop test is at the bottom, so an empty array ends here, before the first read.
+        If inBytes.Length = 0 Then Exit Function
         Do
             If inBytes(index) <= &H7FS Then convCode = inBytes(index) Else convCode = WC_cp1256(inBytes(index))
             ' A zero code is not written and it also ends the loop, so the rest of the input is
@@ -39,8 +39,6 @@ Module Arabic
                 ' 1575", which produces "&#1575;".
                 cp1256ToString = cp1256ToString & "&#" & Trim(Str(convCode)) & ";"
             End If
-            ' index is Int16. With overflow checks on, which is the default, an array longer than
-            ' 32767 bytes raises OverflowException here.
             index += 1
         Loop While convCode <> 0 And index < inBytes.Length
     End Function

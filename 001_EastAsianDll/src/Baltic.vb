@@ -18,12 +18,12 @@ Module Baltic
         ' Returns a string from cp1257 bytes
         ' Convert non-ANSI chars
 
-        Dim index As Int16   'Index on ByteArray (0 to ByteArray.Length)
+        Dim index As Integer   'Index on ByteArray (0 to ByteArray.Length)
         ' Integer rather than Int16, so that adding 65536 below cannot overflow.
         Dim convCode As Integer
         cp1257ToString = ""
-        ' The body runs before the loop test, so the first byte is read unchecked. An empty array
-        ' throws IndexOutOfRangeException and Nothing throws NullReferenceException.
+        ' The loop test is at the bottom, so an empty array ends here, before the first read.
+        If inBytes.Length = 0 Then Exit Function
         Do
             ' Slots 129, 131, 136, 138, 140, 144, 152, 154, 156, 159, 161 and 165 are never
             ' filled, so those bytes read as zero.
@@ -40,8 +40,6 @@ Module Baltic
                 ' 352", which gives "&#352;".
                 cp1257ToString = cp1257ToString & "&#" & Trim(Str(convCode)) & ";"
             End If
-            ' index is Int16. With integer overflow checks on, which is the default, input longer
-            ' than 32767 bytes raises OverflowException here.
             index += 1
         Loop While convCode <> 0 And index < inBytes.Length
     End Function

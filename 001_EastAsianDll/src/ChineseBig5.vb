@@ -6,7 +6,7 @@ Partial Module ChineseBig5
         Dim lastW As Integer
 
         Dim w As String = ""
-        Dim mPosition As Short = 0
+        Dim mPosition As Integer = 0
         ' Input must hold a zero byte: the loop stops only when lastW is zero, from a zero byte,
         ' zero trail byte or zero table entry.
         Do

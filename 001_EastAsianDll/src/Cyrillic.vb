@@ -12,7 +12,7 @@ Module Cyrillic
     'cp1251  - Windows Cyrillic
     Public Function cp1251ToString(ByVal inBytes() As Byte) As String
         Dim outStr As String
-        Dim indx As Short
+        Dim indx As Integer
         Dim unicode As Integer
 
         outStr = ""

@@ -129,10 +129,9 @@ Module GeneralFuncs
 	End Function
 
 	Function stringToBytes(ByVal inpStr As String) As Byte()
-		Dim inpLen As Short, bytePos As Short, stepWide As Short
+		Dim inpLen As Integer, bytePos As Integer, stepWide As Integer
 		Dim strBuff As String
 
-		' inpLen is a Short, so input longer than 32767 characters overflows here.
 		inpLen = Len(inpStr)
 		' The upper bound is inpLen / 4 + 1, which leaves a spare slot for the trailing zero. For
 		' 8 characters, the bounds are 0 to 3, two bytes are written, and the zero goes at index

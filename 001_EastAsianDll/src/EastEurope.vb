@@ -4,14 +4,14 @@
 ''' </summary>
 Module EastEurope
     ''' <summary>
-    ''' InitWC_cp1250 fills only &amp;HA0 to &amp;HFF. Lower entries stay 0 and are never read.
+    ''' InitWC_cp1250 fills &amp;H80 to &amp;HFF. Lower entries stay 0 and are never read.
     ''' </summary>
     Private WC_cp1250(255) As Short
 
     'cp1250  - Windows Eastern European 
     Public Function cp1250ToString(ByVal inBytes() As Byte) As String
         Dim outStr As String
-        Dim indx As Short
+        Dim indx As Integer
         Dim unicode As Integer
 
         outStr = ""
@@ -19,12 +19,11 @@ Module EastEurope
 
         ' inBytes must hold a zero byte, or the read runs past the end of the array.
         Do
-            ' The cutoff here is &HA0, not &H80. Bytes &H80 to &H9F skip the table and come out as
-            ' their own value, e.g. &H80 gives "&#128;".
-            If (inBytes(indx) < &HA0) Then
+            ' Bytes from &H80 up are read from the table, e.g. &H80 gives "&#8364;".
+            If (inBytes(indx) < &H80) Then
                 unicode = inBytes(indx)
             Else
-                ' Every entry from &HA0 to &HFF is assigned, so after initialisation only a zero
+                ' Every entry from &H80 to &HFF is assigned, so after initialisation only a zero
                 ' byte ends the output. Example: &HA3 maps to &H141 and gives "&#321;".
                 unicode = WC_cp1250(inBytes(indx))
             End If
@@ -40,7 +39,7 @@ Module EastEurope
     End Function
 
     ''' <summary>
-    ''' Call before cp1250ToString. Until then every byte from &amp;HA0 up reads 0 and ends the
+    ''' Call before cp1250ToString. Until then every byte from &amp;H80 up reads 0 and ends the
     ''' output.
     ''' </summary>
     Public Sub InitWC_cp1250()
@@ -49,37 +48,69 @@ Module EastEurope
 
     Private Sub InitWC_cp1250_1()
 
+        WC_cp1250(&H80) = &H20AC
+        WC_cp1250(&H81) = &H81
+        WC_cp1250(&H82) = &H201A
+        WC_cp1250(&H83) = &H83
+        WC_cp1250(&H84) = &H201E
+        WC_cp1250(&H85) = &H2026
+        WC_cp1250(&H86) = &H2020
+        WC_cp1250(&H87) = &H2021
+        WC_cp1250(&H88) = &H88
+        WC_cp1250(&H89) = &H2030
+        WC_cp1250(&H8A) = &H160
+        WC_cp1250(&H8B) = &H2039
+        WC_cp1250(&H8C) = &H15A
+        WC_cp1250(&H8D) = &H164
+        WC_cp1250(&H8E) = &H17D
+        WC_cp1250(&H8F) = &H179
+        WC_cp1250(&H90) = &H90
+        WC_cp1250(&H91) = &H2018
+        WC_cp1250(&H92) = &H2019
+        WC_cp1250(&H93) = &H201C
+        WC_cp1250(&H94) = &H201D
+        WC_cp1250(&H95) = &H2022
+        WC_cp1250(&H96) = &H2013
+        WC_cp1250(&H97) = &H2014
+        WC_cp1250(&H98) = &H98
+        WC_cp1250(&H99) = &H2122
+        WC_cp1250(&H9A) = &H161
+        WC_cp1250(&H9B) = &H203A
+        WC_cp1250(&H9C) = &H15B
+        WC_cp1250(&H9D) = &H165
+        WC_cp1250(&H9E) = &H17E
+        WC_cp1250(&H9F) = &H17A
         WC_cp1250(&HA0) = &HA0
-        WC_cp1250(&HA1) = &H104
+        WC_cp1250(&HA1) = &H2C7
         WC_cp1250(&HA2) = &H2D8
         WC_cp1250(&HA3) = &H141
         WC_cp1250(&HA4) = &HA4
-        WC_cp1250(&HA5) = &H13D
-        WC_cp1250(&HA6) = &H15A
+        WC_cp1250(&HA5) = &H104
+        WC_cp1250(&HA6) = &HA6
         WC_cp1250(&HA7) = &HA7
         WC_cp1250(&HA8) = &HA8
-        WC_cp1250(&HA9) = &H160
+        WC_cp1250(&HA9) = &HA9
         WC_cp1250(&HAA) = &H15E
-        WC_cp1250(&HAB) = &H164
-        WC_cp1250(&HAC) = &H179
+        WC_cp1250(&HAB) = &HAB
+        WC_cp1250(&HAC) = &HAC
         WC_cp1250(&HAD) = &HAD
-        WC_cp1250(&HAE) = &H17D
+        WC_cp1250(&HAE) = &HAE
         WC_cp1250(&HAF) = &H17B
         WC_cp1250(&HB0) = &HB0
-        WC_cp1250(&HB1) = &H105
+        WC_cp1250(&HB1) = &HB1
         WC_cp1250(&HB2) = &H2DB
         WC_cp1250(&HB3) = &H142
         WC_cp1250(&HB4) = &HB4
-        WC_cp1250(&HB5) = &H13E
-        WC_cp1250(&HB6) = &H15B
-        WC_cp1250(&HB7) = &H2C7
+        WC_cp1250(&HB5) = &HB5
+        WC_cp1250(&HB6) = &HB6
+        WC_cp1250(&HB7) = &HB7
         WC_cp1250(&HB8) = &HB8
-        WC_cp1250(&HB9) = &H161
+        WC_cp1250(&HB9) = &H105
         WC_cp1250(&HBA) = &H15F
-        WC_cp1250(&HBB) = &H165
-        WC_cp1250(&HBC) = &H17A
+        WC_cp1250(&HBB) = &HBB
+        WC_cp1250(&HBC) = &H13D
         WC_cp1250(&HBD) = &H2DD
-        WC_cp1250(&HBE) = &H17E
+        WC_cp1250(&HBE) = &H13E
         WC_cp1250(&HBF) = &H17C
         WC_cp1250(&HC0) = &H154
         WC_cp1250(&HC1) = &HC1

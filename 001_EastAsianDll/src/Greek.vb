@@ -12,7 +12,7 @@ Module Greek
     'cp1253 - Windows Greek 
     Public Function cp1253ToString(ByVal inBytes() As Byte) As String
         Dim outStr As String
-        Dim indx As Short
+        Dim indx As Integer
         Dim unicode As Integer
 
         outStr = ""

@@ -14,7 +14,7 @@ Module Hebrew
         ' Returns a string from cp1255 bytes
         ' Convert non-ANSI chars
 
-        Dim index As Int16   'Index on ByteArray (0 to ByteArray.Length)
+        Dim index As Integer   'Index on ByteArray (0 to ByteArray.Length)
         ' Integer rather than Int16, so adding 65536 to a negative table entry cannot overflow.
         Dim convCode As Integer
         cp1255ToString = ""
@@ -37,8 +37,6 @@ Module Hebrew
                 ' 1488", so the output is "&#1488;".
                 cp1255ToString = cp1255ToString & "&#" & Trim(Str(convCode)) & ";"
             End If
-            ' index is Int16. With integer overflow checks on, which is the default, input longer
-            ' than 32767 bytes raises OverflowException here.
             index += 1
         Loop While convCode <> 0 And index < inBytes.Length
     End Function

@@ -12,9 +12,8 @@ Partial Module Japanese
     Public Function cp932ToString(ByVal inBytes As Byte()) As String
 
         Dim strW As String = ""
-        ' Short index, so input longer than 32767 bytes overflows. The bytes must end with 0,
-        ' since only 0 stops the loop.
-        Dim i As Short = 0 'inBytes配列のインデックス
+        ' The bytes must end with 0, since only 0 stops the loop.
+        Dim i As Integer = 0 'inBytes配列のインデックス
         Dim usc4 As Integer 'Unicodeスカラ値で使用する
 
         Do

@@ -4,7 +4,7 @@ Partial Module Korean
     Function cp949ToString(ByVal inBytes() As Byte) As String
         Dim wcStr As String
         Dim wc As Int32
-        Dim cp As Int16
+        Dim cp As Integer
         wcStr = ""
         cp = 0
         Do

@@ -14,7 +14,7 @@ Module Thai
         ' Returns a string from cp874 bytes
         ' Convert non-ANSI chars
 
-        Dim index As Int16   'Index on ByteArray (0 to ByteArray.Length)
+        Dim index As Integer   'Index on ByteArray (0 to ByteArray.Length)
         ' Integer, because the 65536 correction below would overflow Int16.
         Dim convCode As Integer
         cp874ToString = ""
@@ -34,8 +34,6 @@ Module Thai
                 ' Str(3585) is " 3585", and Trim drops the space, giving "&#3585;".
                 cp874ToString = cp874ToString & "&#" & Trim(Str(convCode)) & ";"
             End If
-            ' index is Int16. With integer overflow checks on, which is the default, input longer
-            ' than 32767 bytes raises OverflowException here.
             index += 1
         Loop While convCode <> 0 And index < inBytes.Length
     End Function

@@ -12,7 +12,7 @@ Module Turkish
     'cp1254 - Windows Turkish 
     Public Function cp1254ToString(ByVal inBytes() As Byte) As String
         Dim outStr As String
-        Dim indx As Short
+        Dim indx As Integer
         Dim unicode As Integer
 
         outStr = ""
@@ -24,8 +24,8 @@ Module Turkish
             If (inBytes(indx) < &H80) Then
                 unicode = inBytes(indx)
             Else
-                ' &H81, &H8D to &H90, &H9D and &H9E are never assigned. Each reads 0 and stops the
-                ' conversion there, dropping the rest of the input.
+                ' &H81, &H8D to &H90, &H9D and &H9E have no letter and keep their own value, as in
+                ' the Windows code page.
                 unicode = WC_cp1254(inBytes(indx))
             End If
             If (unicode <> 0) Then
@@ -52,6 +52,7 @@ Module Turkish
     Private Sub InitWC_cp1254_1()
 
         WC_cp1254(&H80) = &H20AC
+        WC_cp1254(&H81) = &H81
         WC_cp1254(&H82) = &H201A
         WC_cp1254(&H83) = &H192
         WC_cp1254(&H84) = &H201E
@@ -63,6 +64,10 @@ Module Turkish
         WC_cp1254(&H8A) = &H160
         WC_cp1254(&H8B) = &H2039
         WC_cp1254(&H8C) = &H152
+        WC_cp1254(&H8D) = &H8D
+        WC_cp1254(&H8E) = &H8E
+        WC_cp1254(&H8F) = &H8F
+        WC_cp1254(&H90) = &H90
         WC_cp1254(&H91) = &H2018
         WC_cp1254(&H92) = &H2019
         WC_cp1254(&H93) = &H201C
@@ -75,6 +80,8 @@ Module Turkish
         WC_cp1254(&H9A) = &H161
         WC_cp1254(&H9B) = &H203A
         WC_cp1254(&H9C) = &H153
+        WC_cp1254(&H9D) = &H9D
+        WC_cp1254(&H9E) = &H9E
         WC_cp1254(&H9F) = &H178
         WC_cp1254(&HA0) = &HA0
         WC_cp1254(&HA1) = &HA1

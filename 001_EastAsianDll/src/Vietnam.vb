@@ -14,12 +14,12 @@ Module Vietnam
         ' Returns a string from cp1258 bytes
         ' Convert non-ANSI chars
 
-        Dim index As Int16   'Index on ByteArray (0 to ByteArray.Length)
+        Dim index As Integer   'Index on ByteArray (0 to ByteArray.Length)
         ' Integer so that the 65536 correction cannot overflow, as it would in Int16.
         Dim convCode As Integer
         cp1258ToString = ""
-        ' The test is at the bottom, so the first byte is read before any length check. An empty
-        ' array throws IndexOutOfRangeException and Nothing throws NullReferenceException.
+        ' The loop test is at the bottom, so an empty array ends here, before the first read.
+        If inBytes.Length = 0 Then Exit Function
         Do
             ' Slots 129, 138, 141 to 144, 154, 157 and 158 are never filled, so those bytes read
             ' as zero.
@@ -36,8 +36,6 @@ Module Vietnam
                 ' 8363", which produces "&#8363;".
                 cp1258ToString = cp1258ToString & "&#" & Trim(Str(convCode)) & ";"
             End If
-            ' index is Int16. With overflow checks on, which is the default, input over 32767
-            ' bytes raises OverflowException here.
             index += 1
         Loop While convCode <> 0 And index < inBytes.Length
     End Function

@@ -39,6 +39,20 @@ Public Class EastAsianDllTests
     End Sub
 
     <Fact>
+    Public Sub SingleBytePagesReadEveryHighByte()
+        ' cp1250, not ISO-8859-2, from &H80 up; bytes the page leaves without a letter keep their value.
+        Assert.Equal("&#260;&#169;&#352;&#8364;&#129;", dll.ToString1250("00A500A9008A00800081"))
+        Assert.Equal("&#129;&#287;", dll.ToString1254("008100F0"))
+        Assert.Equal("&#913;", dll.ToString1253("00C100FF"))
+    End Sub
+
+    <Fact>
+    Public Sub InputOver32767BytesIsConvertedWhole()
+        Dim text As String = String.Concat(Enumerable.Repeat("0001", 32768)) & "0041"
+        Assert.EndsWith("&#1;&#65;", dll.ToString1258(text))
+    End Sub
+
+    <Fact>
     Public Sub ByteFFMapsToPrivateUse()
         Assert.Equal("&#63733;", dll.ToString936("00FF"))
         Assert.Equal("&#63735;", dll.ToString949("00FF"))
