@@ -107,8 +107,8 @@ Module Module1
         ' Collection.Add raises an error for a key already present. On Error Resume Next ignores
         ' it, so each trimmed address is kept once, at its first place.
         On Error Resume Next
-        ' Each separator splits the whole input on its own, and all results go into the same
-        ' collection.
+        ' Spaces and semicolons are read as commas, so "a@x.com, b@y.com" gives two addresses.
+        strTo = Replace(Replace(strTo, ";", ","), " ", ",")
         If InStr(strTo, ",") Then
             val = Split(strTo, ",")
             For s = 0 To UBound(val)
@@ -359,9 +359,9 @@ Module Module1
                     Buffer = ""
                 End Try
 
-                ' Numbers are written bare. Other values are quoted with inner quotes doubled, so
-                ' He said "hi" becomes "He said ""hi""".
-                If Not IsNumeric(Buffer) Then
+                ' Numbers without a comma are written bare. Other values are quoted with inner
+                ' quotes doubled, so He said "hi" becomes "He said ""hi""".
+                If Not IsNumeric(Buffer) OrElse Buffer.Contains(",") Then
                     Buffer = Replace(Buffer, """", """""")
                     Buffer = """" & Buffer & """"
                 End If
@@ -484,7 +484,7 @@ Module Module1
             End If
 
         Next
-        ' AddMailing always returns True, so the count of added rows is returned.
+        ' A failed write, which AddMailing has reported, returns 0.
         If AddMailing(Ldt, MailingList) Then Return NewRec
     End Function
 
@@ -499,7 +499,7 @@ Module Module1
     Public Function AddMailing(ByVal Contacts As DataTable, ByVal MailingList As String) As Boolean
         Try
             ' The old list and schema are removed before the new ones are written. If a write
-            ' fails, the old files are already gone, and the result is still True.
+            ' fails, the user is told and the result is False; the caller still holds the rows.
             System.IO.File.Delete(MailingList)
         Catch ex As Exception
 
@@ -514,13 +514,15 @@ Module Module1
         Try
             Contacts.WriteXmlSchema(GetSchema(MailingList))
         Catch ex As Exception
-
+            MsgBox("Could not save the mailing list: " & ex.Message, MsgBoxStyle.Exclamation)
+            Return False
         End Try
 
         Try
             Contacts.WriteXml(MailingList)
         Catch ex As Exception
-
+            MsgBox("Could not save the mailing list: " & ex.Message, MsgBoxStyle.Exclamation)
+            Return False
         End Try
         Return True
     End Function

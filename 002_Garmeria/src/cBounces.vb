@@ -328,7 +328,7 @@ ConfirmedBounce:
 
 NextPopEmail:
                 I += 1
-                PercComplete = (I / ArrEmails.Count) + 1
+                PercComplete = (I / ArrEmails.Count)
                 RaiseEvent PComplete(PercComplete)
 
             Next
@@ -338,9 +338,6 @@ NextPopEmail:
                 ae.item = Emailitem
 
                 'Check Subject for subscribe/unsubscribe
-                If ae.subject.trim.indexof("subs") > -1 Then
-                    MsgBox("now")
-                End If
                 If ae.Subject.Trim.ToLower.IndexOf("unsubscribe") = 0 Then
                     'Unsubscribe request, handled below
                 ElseIf ae.Subject.Trim.ToLower.IndexOf("subscribe") = 0 Then
@@ -785,7 +782,7 @@ continuenext2:
                 y = y - 1
             End If
             y = y + 1
-            If Me.StopNow Then Return Nothing
+            If Me.StopNow Then Exit For
         Next
 
         Blockedlist.SaveFile()
@@ -862,9 +859,9 @@ continuenext2:
 
             End Try
             y = y + 1
-            If Me.StopNow Then Return Nothing
             ' The active list is saved after every row, including rows that changed nothing.
             Subscriptions.SaveMailing()
+            If Me.StopNow Then Exit For
         Next
         Try
             Subscriptions.Close()

@@ -327,7 +327,7 @@ Public Class cCreateEmails
                         Try
                             errCont = ErrContacts.NewRow
                             For Each oC In Contacts.Columns
-                                errCont(oC.ColumnName) = drCont(oC.ColumnName).ToString
+                                If oC.ColumnName <> "Select" Then errCont(oC.ColumnName) = drCont(oC.ColumnName).ToString
                             Next
                             errCont("Result") = "Email Blocked"
                             ErrContacts.Rows.Add(errCont)
@@ -388,7 +388,7 @@ Public Class cCreateEmails
                                     Try
                                         errCont = ErrContacts.NewRow
                                         For Each oC In Contacts.Columns
-                                            errCont(oC.ColumnName) = drCont(oC.ColumnName).ToString
+                                            If oC.ColumnName <> "Select" Then errCont(oC.ColumnName) = drCont(oC.ColumnName).ToString
                                         Next
                                         errCont("Result") = "Static Content"
                                         ErrContacts.Rows.Add(errCont)
@@ -441,7 +441,7 @@ Public Class cCreateEmails
                                     Try
                                         errCont = ErrContacts.NewRow
                                         For Each oC In Contacts.Columns
-                                            errCont(oC.ColumnName) = drCont(oC.ColumnName).ToString
+                                            If oC.ColumnName <> "Select" Then errCont(oC.ColumnName) = drCont(oC.ColumnName).ToString
                                         Next
                                         errCont("Result") = "Static Content"
                                         ErrContacts.Rows.Add(errCont)
@@ -533,7 +533,7 @@ Preview:
                                 Try
                                     errCont = ErrContacts.NewRow
                                     For Each oC In Contacts.Columns
-                                        errCont(oC.ColumnName) = drCont(oC.ColumnName).ToString
+                                        If oC.ColumnName <> "Select" Then errCont(oC.ColumnName) = drCont(oC.ColumnName).ToString
                                     Next
                                     errCont("Result") = strResult
                                     ErrContacts.Rows.Add(errCont)
@@ -1020,12 +1020,13 @@ FN:
         Timer1.Enabled = True
         ' The Forms timer only ticks while messages are pumped, so the DoEvents here is what lets
         ' T advance. T counts one per second, so the wait gives up once T reaches 11. On that
-        ' timeout the function returns Nothing.
+        ' timeout it throws, and the mail fails.
         While doc.DocStatus <> HTMLDOM.eDocStatus.Complete
             Application.DoEvents()
             If T > 10 Then
                 MsgBox("Unable to embed images", MsgBoxStyle.Information)
-                GoTo Line1
+                Timer1.Enabled = False
+                Throw New TimeoutException("The document did not load")
             End If
         End While
         Timer1.Enabled = False
@@ -1083,7 +1084,8 @@ Line1:
             Application.DoEvents()
             If T > 10 Then
                 MsgBox("Unable to embed imags", MsgBoxStyle.Information)
-                GoTo Line1
+                Timer1.Enabled = False
+                Throw New TimeoutException("The document did not load")
             End If
         End While
         Timer1.Enabled = False

@@ -96,12 +96,12 @@ Public Class cDataReader
 
 
     ''' <summary>
-    ''' OleConn wins whenever it is set, even if an ODBC connection was opened later.
+    ''' The connection of the current ConnectionType: OleConn unless an ODBC source was opened last.
     ''' </summary>
     Private ReadOnly Property Connection() As Object
         Get
             Try
-                If Not OleConn Is Nothing Then
+                If Not OleConn Is Nothing AndAlso ConnectionType <> eConnectionType.ODBC Then
                     Return OleConn
                 End If
             Catch ex As Exception
@@ -221,9 +221,8 @@ Public Class cDataReader
     End Function
 
     ''' <summary>
-    ''' Any extension other than xls, csv or mdb is taken as a server database name. ConnectionType
-    ''' is not set here; only the dialog path sets it. UseSSPI defaults to False here, unlike in
-    ''' GetConnString.
+    ''' Any extension other than xls, csv or mdb is taken as a server database name, all through OLE
+    ''' DB. UseSSPI defaults to False here, unlike in GetConnString.
     ''' </summary>
     Private Sub OpenConnection(ByVal DataSource As String, Optional ByVal ServerName As String = "", Optional ByVal UseSSPI As Boolean = False, Optional ByVal UID As String = "", Optional ByVal PWD As String = "")
 
@@ -236,6 +235,7 @@ Public Class cDataReader
         Else
             OleConn = New OleDbConnection(GetConnString(eDatabase.SQL, DataSource, ServerName, UseSSPI, UID, PWD))
         End If
+        ConnectionType = eConnectionType.OleDB
 
         OleConn.Open()
 
@@ -311,7 +311,7 @@ Public Class cDataReader
     'Excel Specific
     Public Function GetData(Optional ByVal Sheet As String = "") As DataSet
 
-        If OleConn Is Nothing Or OleConn.State <> System.Data.ConnectionState.Open Then
+        If OleConn Is Nothing OrElse OleConn.State <> System.Data.ConnectionState.Open Then
             Try
                 OpenConnection(FileName)
             Catch ex As Exception
@@ -456,10 +456,11 @@ Public Class cDataReader
 
             For Each dwXls In dtXls.Rows
                 ' Jet lists worksheets with a trailing "$", so "Sheet1$" becomes "Sheet1". Names
-                ' of sheets with spaces also keep their leading quote, which GetData removes.
+                ' of sheets with spaces also keep their leading quote, which GetData removes. A
+                ' named range has neither and keeps its whole name.
                 strTable = dwXls.Item("TABLE_NAME").ToString
 
-                strTable = strTable.Substring(0, Len(strTable) - 1)
+                If strTable.EndsWith("$") Or strTable.EndsWith("'") Then strTable = strTable.Substring(0, Len(strTable) - 1)
                 colTables.Add(strTable, , , )
             Next
 
@@ -546,9 +547,7 @@ Public Class cDataReader
 
             Count += 1
         Next
-        ' Delete only marks the row. It stays in Rows and in Rows.Count until AcceptChanges, and
-        ' reading its values throws.
-        Dt.Rows(0).Delete()
+        Dt.Rows.RemoveAt(0)
     End Sub
 
 
@@ -556,9 +555,9 @@ Public Class cDataReader
 
         'Guarentees access
         Try
-            ' GetData is called without a sheet, so for an xls file it raises 908 and this returns
-            ' False. A Nothing result or any other error also falls through to the default False.
-            If GetData().Tables(0).Rows.Count > 0 Then Return True
+            ' An xls file is read from its first sheet. A Nothing result or any error falls through
+            ' to the default False.
+            If GetData(If(GetExtension(FileName) = "xls", Sheets(1), "")).Tables(0).Rows.Count > 0 Then Return True
         Catch ex As Exception
 
         End Try

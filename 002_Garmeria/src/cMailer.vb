@@ -232,8 +232,7 @@ Public Class cMailer
         If MailMessage Is Nothing Then Exit Sub
 
         Try
-            ' ReadFile returns the text "Error" instead of throwing, so an unreadable template
-            ' becomes the body.
+            ' An unreadable template raises error 904.
             Dim HTML As String = ReadFile(FileName)
 
             MailMessage.Body = HTML
@@ -242,7 +241,7 @@ Public Class cMailer
         End Try
     End Sub
     ''' <summary>
-    ''' Returns the whole file text, or "Error" if it cannot be opened or read.
+    ''' Returns the whole file text; an error opening or reading it reaches the caller.
     ''' </summary>
     Private Function ReadFile(ByVal FileName As String)
         Try
@@ -252,7 +251,7 @@ Public Class cMailer
             sr.Close()
             Return Body
         Catch ex As Exception
-            Return "Error"
+            Throw
         End Try
     End Function
 
@@ -437,7 +436,7 @@ Public Class cMailer
         Dim H As New HTMLDOM(HTML)
 
         ' T counts one-second ticks. The loop waits about 11 seconds for the document to load,
-        ' then gives up and returns Nothing.
+        ' then stops the timer, gives up and returns Nothing.
         T = 0
         Timer1 = New Timer
         Timer1.Interval = 1000
@@ -449,6 +448,7 @@ Public Class cMailer
             Application.DoEvents()
             If T > 10 Then
                 MsgBox("Unable to embed imags", MsgBoxStyle.Information)
+                Timer1.Enabled = False
                 Exit Function
             End If
         Loop

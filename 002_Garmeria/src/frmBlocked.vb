@@ -114,6 +114,7 @@ Public Class frmBlocked
         Try
             DsEmail.WriteXml(GetBlockedFile)
         Catch ex As Exception
+            MsgBox("Could not save the blocked list: " & ex.Message, MsgBoxStyle.Exclamation)
         End Try
 
     End Sub
@@ -137,7 +138,8 @@ Public Class frmBlocked
         If IO.Directory.Exists(GetBlockedPath) = False Then
             Try
                 IO.Directory.CreateDirectory(GetBlockedPath)
-                ' On first run there is no table until AddEmail creates one.
+                ' On first run the list starts as an empty table.
+                CreateEmails()
                 Exit Sub
             Catch ex As Exception
             End Try
@@ -146,8 +148,8 @@ Public Class frmBlocked
         Try
             DsEmail.ReadXml(GetBlockedFile)
         Catch ex As Exception
-            ' If the file is missing, DsEmail has no tables. AddEmail's Tables.Count check handles
-            ' that.
+            ' If the file is missing, the list starts as an empty table.
+            CreateEmails()
             Exit Sub
         End Try
         Dim key(0) As DataColumn

@@ -39,7 +39,7 @@ Public Class frmBounceBacks
     ' cBounces reports POP3 progress from 1 to 2 (it adds 1 to the fraction done) and Outlook
     ' progress from 0 to 1.
     Private Sub Bounces_PComplete(ByVal Perc As Double) Handles Bounces.PComplete
-        OnUI(Sub() pbProgress.Value = CInt(If(Perc > 1, Perc - 1, Perc) * 100))
+        OnUI(Sub() pbProgress.Value = CInt(Perc * 100))
     End Sub
 
     Private Sub Bounces_LoginFail() Handles Bounces.LoginFail

@@ -98,7 +98,8 @@ Public Class frmCols
     Public Sub SaveMailing()
         If Contacts Is Nothing = False And MailingList <> "" Then
             Try
-                AddMailing(Contacts, MailingList)
+                ' A failed write keeps the form changed, so closing asks again.
+                If Not AddMailing(Contacts, MailingList) Then Exit Sub
             Catch ex As Exception
 
             End Try
@@ -116,7 +117,7 @@ Public Class frmCols
 
         ' CellValidating also fires when leaving an unedited cell, so an unchanged value neither
         ' rebuilds Contacts nor marks the dialog dirty.
-        If dgColumns.CurrentCell.Value <> e.FormattedValue Then
+        If dgColumns.CurrentCell.Value.ToString <> e.FormattedValue Then
             If ColumnExists(CStr(e.FormattedValue)) Then
                 MsgBox("Column Name already exists", MsgBoxStyle.Information)
                 e.Cancel = True
@@ -124,7 +125,7 @@ Public Class frmCols
             End If
             ' This runs before the grid commits the edit, so Columns still holds the old name, and
             ' SaveChanges can find the renamed column by that name.
-            SaveChanges(CStr(dgColumns.CurrentCell.Value), CStr(e.FormattedValue))
+            SaveChanges(dgColumns.CurrentCell.Value.ToString, CStr(e.FormattedValue))
             Dirty = True
         End If
     End Sub

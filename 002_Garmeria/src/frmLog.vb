@@ -35,7 +35,7 @@ Public Class frmLog
 
         End Try
         Try
-            dgResults.Rows(1).Selected = True
+            dgResults.Rows(0).Selected = True
         Catch ex As Exception
 
         End Try
@@ -97,6 +97,7 @@ Public Class frmLog
         Dim file As String
         Dim ds As New DataSet
         file = System.IO.Path.GetTempPath & GetFileNoExt(Me.ActiveLogFile) & ".csv"
+        If Results Is Nothing Then MsgBox("Could not export the log file", MsgBoxStyle.Information) : Exit Sub
         ds.Tables.Add(Results.Copy)
         ConvertToCSV(ds, file)
         Shell("Explorer " & file, AppWinStyle.MaximizedFocus)

@@ -26,6 +26,7 @@ Public Class frmMailing
         btnAdd.Enabled = Not AllowEdit
         btnRemove.Enabled = Not AllowEdit
         btnExport.Enabled = Not AllowEdit
+        btnPurge.Enabled = Not AllowEdit
         dgContacts.ReadOnly = Not AllowEdit
         ' The list grid is disabled while editing so the active list cannot change under unsaved
         ' edits.
@@ -177,16 +178,16 @@ Public Class frmMailing
             End Try
         End If
     End Sub
-    Sub SaveMailing(ByVal TblContacts As DataTable, ByVal MailingList As String)
+    Function SaveMailing(ByVal TblContacts As DataTable, ByVal MailingList As String) As Boolean
 
         Try
-            AddMailing(TblContacts, MailingList)
+            Return AddMailing(TblContacts, MailingList)
         Catch ex As Exception
 
         End Try
 
 
-    End Sub
+    End Function
 
 
 
@@ -350,6 +351,8 @@ Public Class frmMailing
             RemoveHandler dgContacts.CellValidating, AddressOf ValidateCell
             ' Only the first selected row is passed, and dgMailingLists has MultiSelect off.
             DeleteMailing(dgMailingLists.SelectedRows.Item(0).Index)
+            ' LoadList, run for the list selected next, may have attached it already.
+            RemoveHandler dgContacts.CellValidating, AddressOf ValidateCell
             AddHandler dgContacts.CellValidating, AddressOf ValidateCell
 
         End If
@@ -386,6 +389,8 @@ Public Class frmMailing
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Information)
         End Try
+        ' Nothing is open until the next list is selected, so closing writes no deleted list back.
+        ActiveMailingList = ""
 
         AddHandler dgMailingLists.SelectionChanged, AddressOf dgMailingLists_SelectionChanged
 
@@ -559,7 +564,7 @@ Public Class frmMailing
 
             Email = InputBox("Please enter the new contact's email address", "New Contact")
 
-            If Not IsValidEmail(Email) Then
+            If Email <> "" AndAlso Not IsValidEmail(Email) Then
                 MsgBox("Invalid email address", MsgBoxStyle.Information)
             ElseIf EmailExists(Email) Then
                 MsgBox("Email is already in the list", MsgBoxStyle.Information)
@@ -816,6 +821,7 @@ Public Class frmMailing
                 MailingList = dgMailingLists.Rows(i).Cells("MailingListPath").Value
                 TblContacts = GetList(MailingList)
                 RowIndex = 0
+                Dim Purged As Integer = Cnt
                 ' Rows are removed while the loop runs, so RowIndex steps back after each removal
                 ' and the same index is read again. The loop still runs once per original row. For
                 ' example, with three rows where the middle one is blocked: index 0 is kept, index
@@ -833,7 +839,8 @@ Public Class frmMailing
                 Next
 
                 Try
-                    SaveMailing(TblContacts, MailingList)
+                    ' A list that could not be written keeps its rows, so they are not counted.
+                    If Not SaveMailing(TblContacts, MailingList) Then Cnt = Purged
                 Catch ex As Exception
 
                 End Try

@@ -175,6 +175,7 @@ Partial Public Class frmMain
                 End Select
 
             Catch ex As Exception
+                MsgBox("Could not read the file: " & ex.Message, MsgBoxStyle.Information)
             End Try
         ElseIf radDatabase.Checked Then
 

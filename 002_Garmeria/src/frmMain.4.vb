@@ -138,6 +138,7 @@ Partial Public Class frmMain
             Application.DoEvents()
             If T > 10 Then
                 MsgBox("Unable to embed images", MsgBoxStyle.Information)
+                Timer1.Enabled = False
                 Exit Function
             End If
         Loop
@@ -189,6 +190,7 @@ Partial Public Class frmMain
             Application.DoEvents()
             If T > 10 Then
                 MsgBox("Unable to embed imags", MsgBoxStyle.Information)
+                Timer1.Enabled = False
                 Exit Function
             End If
         Loop
@@ -213,8 +215,8 @@ Partial Public Class frmMain
 
                 U.UploadFile(IO.File.ReadAllBytes(NewPath), GetFile(NewPath), "upload")
 
-                ' No separator is added before "upload\", so UploadURL must already end with one.
-                NewLink = My.Settings.UploadURL.Trim & "upload\" & GetFile(NewPath)
+                ' No separator is added before "upload/", so UploadURL must already end with one.
+                NewLink = My.Settings.UploadURL.Trim & "upload/" & GetFile(NewPath)
                 NewLink = NewLink.Replace("\\", "\")
 
                 Dim Src As String
@@ -354,8 +356,9 @@ Partial Public Class frmMain
 
             If MailingExists(MailingList) = False Then
                 'Mailing doesn't exist add
-                AddMailing(dt, GetMailingListPath() & MailingList & ".lst")
-                MsgBox(rows & " contacts added", MsgBoxStyle.Information)
+                If AddMailing(dt, GetMailingListPath() & MailingList & ".lst") Then
+                    MsgBox(rows & " contacts added", MsgBoxStyle.Information)
+                End If
 
             Else
                 If bUpdate Then
@@ -372,8 +375,9 @@ Partial Public Class frmMain
                 Else
                     If MsgBox("Mailing List already exists, overwrite?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                         'Mailing Exists see if user wants to overwrite
-                        AddMailing(dt, GetMailingListPath() & MailingList & ".lst")
-                        MsgBox(rows & " contacts added", MsgBoxStyle.Information)
+                        If AddMailing(dt, GetMailingListPath() & MailingList & ".lst") Then
+                            MsgBox(rows & " contacts added", MsgBoxStyle.Information)
+                        End If
                     End If
                 End If
             End If
@@ -610,6 +614,7 @@ Partial Public Class frmMain
                     Try
                         Me.RichTextBox1.LoadFile(_Path, RichTextBoxStreamType.RichText)
                     Catch ex As Exception
+                        MsgBox("Error importing file: " & vbCrLf & vbCrLf & ex.Message, MsgBoxStyle.Information)
                     End Try
             End Select
         End If
@@ -634,6 +639,7 @@ Partial Public Class frmMain
         Do Until web.DocStatus = HTMLDOM.eDocStatus.Complete
             Application.DoEvents()
             If T > 10 Then
+                Timer1.Enabled = False
                 Exit Function
             End If
         Loop
@@ -653,7 +659,7 @@ Partial Public Class frmMain
 
         Dim S1 As String
         S1 = HTML
-        Do While S1.IndexOf("src") <> -1
+        Do While HTML.IndexOf("src") <> -1
             S1 = HTML
 
             Dim i As Integer
@@ -665,7 +671,7 @@ Partial Public Class frmMain
             S1 = S1.Substring(i + 1, S1.Length - (i + 1))
             S1 = S1.Substring(0, S1.IndexOf(Chr(34)))
 
-            sPath = TempPath & "/" & sPath
+            sPath = TempPath & "/" & GetPath(S1)
             sPath = sPath.Replace("//", "/")
             If IO.Directory.Exists(sPath) Then
                 Return sPath

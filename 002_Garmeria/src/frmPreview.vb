@@ -17,6 +17,7 @@ Public Class frmPreview
         Try
             Me.WebBrowser1.Document.Body.InnerHtml = HTML
         Catch ex As Exception
+            MsgBox("Could not show the preview: " & ex.Message, MsgBoxStyle.Information)
 
         End Try
     End Sub

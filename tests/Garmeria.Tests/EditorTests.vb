@@ -124,6 +124,10 @@ Public Class EditorTests
             f.Show()
             WithDialogs(Sub() f.ImportToolStripMenuItem.PerformClick(), Sub(d) If d.Controls.OfType(Of ComboBox).Any() Then TypeFileName(d, path))
             AssertOffer(f.RichTextBox1)
+            ' The images' folder beside the template is found, whichever img names it.
+            Dim dir As String = IO.Path.GetDirectoryName(path)
+            IO.Directory.CreateDirectory(IO.Path.Combine(dir, "pics"))
+            Assert.Equal(dir & "/pics", f.GetImagePath("<p><img src=""pics/a.png""><img src=""other/b.png""></p>", dir))
         End Using
     End Sub
 

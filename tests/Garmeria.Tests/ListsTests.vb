@@ -30,6 +30,9 @@ Public Class ListsTests
             WithDialogs(Sub() m.BlockedEmailsToolStripMenuItem.PerformClick(),
                         Sub(f)
                             Dim b As frmBlocked = f
+                            ' No list saved yet: typing a domain filters an empty list.
+                            b.cboDomain.Text = "@two"
+                            b.cboDomain.Text = ""
                             WithDialogs(Sub() b.btnAdd.PerformClick(),
                                         Sub(i) If TypeOf i Is frmInput Then Find(Of TextBox)(i, "txtEmails").Lines = {"ann@one.com", "bob@two.net"})
                             added = Blocked()
@@ -50,7 +53,8 @@ Public Class ListsTests
         Clean()
         Dim answers As New Queue(Of String)({"Clients", "carl@three.org", "dora@four.com", "zoe@five.net"})
         Dim prompt = Sub(i As Form) i.Controls.OfType(Of TextBox).First().Text = answers.Dequeue()
-        Dim csv As String = "", asked As String = "", left() As String
+        Dim csv As String = "", asked As String = "", left() As String, purge As Boolean = True, failed As String = "", askedAgain As String = ""
+        Dim xsd As String = GetMailingListPath() & "Clients.xsd"
         Using m As New frmMain
             m.Show()
             WithDialogs(Sub() m.MailingListsToolStripMenuItem.PerformClick(),
@@ -58,6 +62,7 @@ Public Class ListsTests
                             Dim ml As frmMailing = f
                             WithDialogs(Sub() ml.btnAdd.PerformClick(), prompt)
                             ml.btnEdit.PerformClick()
+                            purge = ml.btnPurge.Enabled
                             WithDialogs(Sub() ml.btnAddContact.PerformClick(), prompt)
                             WithDialogs(Sub() ml.btnAddContact.PerformClick(), prompt)
                             WithDialogs(Sub() ml.btnAddContact.PerformClick(), prompt)
@@ -87,6 +92,24 @@ Public Class ListsTests
                             b.SaveFile()
                             WithDialogs(Sub() ml.btnPurge.PerformClick())
                             left = ml.Contacts.Rows.Cast(Of DataRow).Select(Function(r) r("Email Address").ToString).ToArray()
+                            ml.btnEdit.PerformClick()
+                            WithDialogs(Sub() ml.btnEditColumns.PerformClick(),
+                                        Sub(c)
+                                            ' A rename whose save can't write: closing asks again.
+                                            Dim g = Find(Of DataGridView)(c, "dgColumns")
+                                            g.CurrentCell = g.Rows(0).Cells(0)
+                                            g.BeginEdit(True)
+                                            g.EditingControl.Text = "Full Name"
+                                            g.CurrentCell = g.Rows(1).Cells(0)
+                                            File.Delete(xsd)
+                                            Directory.CreateDirectory(xsd)
+                                            WithDialogs(Sub() CType(c, frmCols).btnSave.PerformClick(), Sub(q) failed = MessageText(q))
+                                            Directory.Delete(xsd)
+                                            WithDialogs(Sub() c.Close(), Sub(q) askedAgain = MessageText(q))
+                                        End Sub)
+                            ml.btnEdit.PerformClick()
+                            ' The only list is deleted: closing the window writes nothing back.
+                            WithDialogs(Sub() ml.btnRemove.PerformClick())
                         End Sub)
         End Using
         Assert.Equal("Save changes?", asked)
@@ -94,6 +117,10 @@ Public Class ListsTests
                      """"","""",""dora@four.com"",""""" & vbNewLine &
                      """"","""",""carl@three.org"",""""" & vbNewLine, csv)
         Assert.Equal({"carl@three.org"}, left)
+        Assert.False(purge)
+        Assert.StartsWith("Could not save the mailing list", failed)
+        Assert.Equal("Save changes?", askedAgain)
+        Assert.False(File.Exists(GetMailingListPath() & "Clients.lst"))
     End Sub
 
     <Fact>
@@ -104,9 +131,11 @@ Public Class ListsTests
             log.Columns.Add(c)
         Next
         log.Rows.Add("Hi", "Ann", "ann@one.com", "Success", "Sent", "<p>Hi</p>")
-        log.Rows.Add("Hi", "Bob", "bob@two.net", "Fail", "Email Blocked", "<p>Hi</p>")
+        log.Rows.Add("Hi", "Bob", "bob@two.net", "Fail", "Email Blocked", "1,234")
         SaveLog(log)
-        Dim logs, results As Integer, csv As String = "", seen As New List(Of String)
+        File.WriteAllText(GetLogPath() & "broken.log", "not a log")
+        File.SetLastWriteTime(GetLogPath() & "broken.log", Now.AddDays(-1))
+        Dim logs, results As Integer, csv As String = "", seen As New List(Of String), said As String = ""
         Using m As New frmMain
             m.Show()
             WithDialogs(Sub() m.LogsToolStripMenuItem.PerformClick(),
@@ -118,14 +147,18 @@ Public Class ListsTests
                             csv = File.ReadAllText(Path.GetTempPath() & GetFileNoExt(l.ActiveLogFile) & ".csv")
                             seen.AddRange(WithDialogs(Sub() l.btnFailed.PerformClick()))
                             seen.AddRange(WithDialogs(Sub() l.ShowPreview(1)))
+                            l.dgLogs.ClearSelection()
+                            l.dgLogs.Rows(1).Selected = True
+                            WithDialogs(Sub() l.btnExport.PerformClick(), Sub(q) said = MessageText(q))
                         End Sub)
         End Using
-        Assert.Equal({1, 2}, {logs, results})
+        Assert.Equal({2, 2}, {logs, results})
         Assert.Equal("Subject,Name,Email,Result,Status,Body" & vbNewLine &
                      """Hi"",""Ann"",""ann@one.com"",""Success"",""Sent"",""<p>Hi</p>""" & vbNewLine &
-                     """Hi"",""Bob"",""bob@two.net"",""Fail"",""Email Blocked"",""<p>Hi</p>""" & vbNewLine, csv)
+                     """Hi"",""Bob"",""bob@two.net"",""Fail"",""Email Blocked"",""1,234""" & vbNewLine, csv)
         Assert.Equal({"bob@two.net"}, Blocked())
         Assert.Contains("Preview", seen)
+        Assert.Equal("Could not export the log file", said)
     End Sub
 
 End Class

@@ -76,9 +76,9 @@ Public Class OutlookTests
         Dim blocked As New frmBlocked
         blocked.AddEmail("bob@example.test")
         blocked.SaveFile()
-        Dim errors As DataTable = Nothing
+        Dim errors As DataTable = Nothing, full As DataTable = Nothing
         Try
-            Send(Sub(f) If TypeOf f Is frmErrors Then errors = CType(f, frmErrors).dgErrs.DataSource)
+            Send(Sub(f) If TypeOf f Is frmErrors Then errors = CType(f, frmErrors).dgErrs.DataSource : full = CType(f, frmErrors).FullData)
         Finally
             File.Delete(GetBlockedFile())
         End Try
@@ -88,6 +88,7 @@ Public Class OutlookTests
         Assert.Single(sent, Function(m) m.Contains("To: ann@example.test") AndAlso m.Contains("Dear Ann"))
         Assert.Single(sent, Function(m) m.Contains("To: mei@example.test") AndAlso m.Contains("Dear Mei"))
         Assert.Equal({"bob@example.test", "Email Blocked"}, {errors.Rows(0)("Email"), errors.Rows(0)("Result")})
+        Assert.Equal({"Bob Ray", "Email Blocked"}, {full.Rows(0)("FullName"), full.Rows(0)("Result")})
         Assert.All(sent, Sub(m) Assert.DoesNotContain("Importance: low", m))
     End Sub
 

@@ -88,8 +88,8 @@ Public Class RecipientsTests
         End Using
     End Sub
 
-    ''' <summary>Clicks "Mailing list", picks the list (or "New Mailing List" and types name).</summary>
-    Friend Shared Sub SaveTo(ByVal f As frmMain, ByVal pick As String, Optional ByVal name As String = "")
+    ''' <summary>Clicks "Mailing list", picks the list (or "New Mailing List" and types name); said gets the messages.</summary>
+    Friend Shared Sub SaveTo(ByVal f As frmMain, ByVal pick As String, Optional ByVal name As String = "", Optional ByVal said As List(Of String) = Nothing)
         WithDialogs(Sub() f.btnMailing.PerformClick(),
                     Sub(d)
                         If TypeOf d Is frmSelectMailing Then
@@ -99,6 +99,8 @@ Public Class RecipientsTests
                             Find(Of Button)(d, "btnOK").PerformClick()
                         ElseIf d.Text = "New Mailing List" Then
                             Type(d, name)
+                        ElseIf said IsNot Nothing Then
+                            said.Add(MessageText(d))
                         End If
                     End Sub)
     End Sub
@@ -126,6 +128,12 @@ Public Class RecipientsTests
             SaveTo(f, "New Mailing List", "Clients")
             f.btnSelTable.PerformClick()
             Assert.Equal({"dave@example.com"}, Shown(f, "Email"))
+
+            ' A list whose file can't be written says so, and not that contacts were added.
+            Dim said As New List(Of String)
+            IO.Directory.CreateDirectory(GetMailingListPath() & "Locked.xsd")
+            SaveTo(f, "New Mailing List", "Locked", said)
+            Assert.StartsWith("Could not save the mailing list", said.Single())
         End Using
     End Sub
 

@@ -51,7 +51,7 @@ Public Class WebServiceTests
         Using main As New frmMain
             Dim html As String = main.UploadImages("<html><body><p>Hi</p><img src=""file:///C:/pics/logo.png""><img src=""photo.png""></body></html>")
             Dim links() As String = Regex.Matches(html, "src=""([^""]+)""").Cast(Of Match).Select(Function(m) m.Groups(1).Value).ToArray()
-            Assert.All(links, Sub(l) Assert.StartsWith(Garmeria.My.MySettings.Default.UploadURL & "upload\", l))
+            Assert.All(links, Sub(l) Assert.StartsWith(Garmeria.My.MySettings.Default.UploadURL & "upload/", l))
             Assert.Equal(logo, New Net.WebClient().DownloadData(links(0)))
             Assert.Equal(photo, New Net.WebClient().DownloadData(links(1)))
         End Using
