@@ -24,7 +24,7 @@ Public Class ListsTests
     <Fact>
     Public Sub G15_BlockedAddressesAreAddedFilteredByDomainAndRemoved()
         Clean()
-        Dim added(), shown(), left() As String
+        Dim added(), shown(), left() As String, said As New List(Of String)
         Using m As New frmMain
             m.Show()
             WithDialogs(Sub() m.BlockedEmailsToolStripMenuItem.PerformClick(),
@@ -41,11 +41,18 @@ Public Class ListsTests
                             b.lstEmail.SelectedIndex = 0
                             WithDialogs(Sub() b.btnRemove.PerformClick())
                             left = Blocked()
+                            ' A list file that can't be written: the add says so.
+                            File.Delete(GetBlockedFile())
+                            Directory.CreateDirectory(GetBlockedFile())
+                            WithDialogs(Sub() b.btnAdd.PerformClick(),
+                                        Sub(i) If TypeOf i Is frmInput Then Find(Of TextBox)(i, "txtEmails").Text = "cy@three.org" Else said.Add(MessageText(i)))
+                            Directory.Delete(GetBlockedFile())
                         End Sub)
         End Using
         Assert.Equal({"ann@one.com", "bob@two.net"}, added)
         Assert.Equal({"bob@two.net"}, shown)
         Assert.Equal({"ann@one.com"}, left)
+        Assert.StartsWith("Could not save the blocked list", said.First())
     End Sub
 
     <Fact>
