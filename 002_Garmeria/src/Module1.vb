@@ -117,25 +117,7 @@ Module Module1
             Next s
             bln = True
         End If
-        If InStr(strTo, " ") Then
-            val = Split(strTo, " ")
-            For s = 0 To UBound(val)
-                If Trim(val(s)) <> "" Then col.Add(Trim(val(s)), Trim(val(s)))
-
-            Next s
-            bln = True
-        End If
-
-        If InStr(strTo, ";") Then
-            val = Split(strTo, ";")
-            For s = 0 To UBound(val)
-                If Trim(val(s)) <> "" Then col.Add(Trim(val(s)), Trim(val(s)))
-
-            Next s
-            bln = True
-        End If
-        ' With no comma, space or semicolon, the input is added once as it stands, untrimmed and
-        ' without a key.
+        ' With no comma, space or semicolon, the input is added once as it stands, without a key.
         If Not bln Then
             col.Add(strTo)
         End If
@@ -513,12 +495,6 @@ Module Module1
 
         Try
             Contacts.WriteXmlSchema(GetSchema(MailingList))
-        Catch ex As Exception
-            MsgBox("Could not save the mailing list: " & ex.Message, MsgBoxStyle.Exclamation)
-            Return False
-        End Try
-
-        Try
             Contacts.WriteXml(MailingList)
         Catch ex As Exception
             MsgBox("Could not save the mailing list: " & ex.Message, MsgBoxStyle.Exclamation)

@@ -1066,7 +1066,6 @@ FN:
 
         Next
         Return doc.docBodyInnerHtml
-Line1:
     End Function
     Private Sub _Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles _Timer1.Tick
         T = T + 1
@@ -1130,7 +1129,6 @@ Line1:
         Next
 
         Return doc.docBodyInnerHtml
-Line1:
     End Function
     Public Sub SetStatus(ByVal Msg As String)
         MainForm.lblStatus.Text = Msg
