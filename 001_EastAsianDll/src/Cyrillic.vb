@@ -18,8 +18,8 @@ Module Cyrillic
         outStr = ""
         indx = 0
 
-        ' inBytes must hold a zero byte at an index that indx, a Short, can reach; otherwise the
-        ' read runs past the end of the array. Example: &HC0 &H41 &H00 gives "&#1040;&#65;".
+        ' inBytes must hold a zero byte, or the read runs past the end of the array. Example: &HC0
+        ' &H41 &H00 gives "&#1040;&#65;".
         Do
             If (inBytes(indx) < &H80) Then
                 unicode = inBytes(indx)

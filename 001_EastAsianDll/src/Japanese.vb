@@ -37,7 +37,7 @@ Partial Module Japanese
             ElseIf inBytes(i) >= &HA1 And inBytes(i) <= &HDF Then
 
                 '半角カナ
-                usc4 = CInt(inBytes(i) - 320)
+                usc4 = inBytes(i) - 320
 
             ElseIf inBytes(i) >= &H81 And inBytes(i) <= &H9F Or _
                    inBytes(i) >= &HE0 And inBytes(i) <= &HFC Then

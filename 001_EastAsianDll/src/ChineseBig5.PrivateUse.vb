@@ -5,7 +5,6 @@ Partial Module ChineseBig5
     ''' or reordering a range shifts every later start value.
     ''' </summary>
     Public Sub InitWC_cp950_8()
-        'part 8
         'Private-Use Area(0xFE4F-0xFE7E)
         Dim i As Integer
         For i = &HFE4F To &HFE7E
