@@ -1,9 +1,3 @@
-Imports System.Web
-Imports System.Web.UI.WebControls
-Imports System.IO
-Imports System.Xml
-
-
 Module Module1
 
 #Region "Vars"
@@ -270,7 +264,7 @@ Module Module1
         ' A table that already belongs to another DataSet cannot be added and throws here.
         ds.Tables.Add(ResTbl)
         ' Names only go down to the minute, so a second log in the same minute replaces the first.
-        Dim LogName As String = GetLogPath() & GettimeStamp() & ".log"
+        Dim LogName As String = GetLogPath() & GetTimeStamp() & ".log"
 
         If Not System.IO.Directory.Exists(GetLogPath()) Then
             Try
@@ -289,7 +283,7 @@ Module Module1
     End Sub
 
     Public Sub SaveTemplate(ByVal Body As String)
-        Dim LogName As String = GetLogPath() & GettimeStamp() & ".tpl"
+        Dim LogName As String = GetLogPath() & GetTimeStamp() & ".tpl"
 
         If Not System.IO.Directory.Exists(GetLogPath()) Then
             Try
@@ -304,7 +298,7 @@ Module Module1
 
     End Sub
 
-    Public Function GettimeStamp() As String
+    Public Function GetTimeStamp() As String
         ' Month and day are not zero-padded. Hours and minutes are, as four digits in 24-hour
         ' form.
         Return Now.Year & "_" & Now.Month & "_" & Now.Day & "_" & Format(Now, "HHmm").ToString()

@@ -1,6 +1,3 @@
-Imports System.Xml
-Imports System.IO
-
 Public Class cBounces
 
 

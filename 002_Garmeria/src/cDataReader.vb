@@ -1,8 +1,6 @@
 Imports System.Data.OleDb
 Imports System.Data.Odbc
 
-Imports ADODB
-
 Public Class cDataReader
 
     'General

@@ -1,6 +1,5 @@
 Imports System.Net.Mail
 Imports System.Net
-Imports Garmeria.frmMain
 Imports mshtml
 Public Class cMailer
 
@@ -377,7 +376,7 @@ Public Class cMailer
         Ds.Tables.Add(ResTbl.Copy)
 
         ' One log per minute. A second save in the same minute writes over the same file.
-        Dim Path As String = GetLogPath() & GettimeStamp() & ".log"
+        Dim Path As String = GetLogPath() & GetTimeStamp() & ".log"
 
         If IO.Directory.Exists(GetLogPath) = False Then
             Try
@@ -399,7 +398,7 @@ Public Class cMailer
 
     End Sub
     Public Sub SaveTemplate(Body As String)
-        Dim Path As String = GetLogPath() & GettimeStamp() & ".tpl"
+        Dim Path As String = GetLogPath() & GetTimeStamp() & ".tpl"
 
         If IO.Directory.Exists(GetLogPath) = False Then
             Try
@@ -413,7 +412,7 @@ Public Class cMailer
         IO.File.WriteAllText(Path, Body)
 
     End Sub
-    Public Function GettimeStamp() As String
+    Public Function GetTimeStamp() As String
 
         ' Month, day and hour parts are not zero-padded. For example, March gives "_3_", so names
         ' do not sort in time order.

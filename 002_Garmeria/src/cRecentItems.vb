@@ -16,7 +16,7 @@ Public Class cRecentItems
 
         ' Slot 1 always holds the newest file. Each older entry moves one slot down, and whatever
         ' was in slot 10 is overwritten.
-        MoveAlongrecent()
+        MoveAlongRecent()
         SaveSetting(AppName, "Config", "File1", FileName)
     End Sub
 
@@ -31,7 +31,7 @@ Public Class cRecentItems
         Return f
 
     End Function
-    Public Sub MoveAlongrecent()
+    Public Sub MoveAlongRecent()
         Dim S As String
         ' Runs from the bottom up so each entry is copied before it is overwritten.
         For I = 9 To 1 Step -1

@@ -1,6 +1,3 @@
-Imports system.text
-Imports system.xml
-
 Public Class frmBlocked
     Dim Names As Collection
     Public NewEmails As String

@@ -1,4 +1,3 @@
-Imports Garmeria.Module1
 Imports System.IO
 Public Class frmMailing
     Inherits System.Windows.Forms.Form

@@ -82,8 +82,8 @@ Partial Class frmMain
         Me.ToolStripButton1 = New System.Windows.Forms.ToolStripButton
         Me.cboIndent = New System.Windows.Forms.ToolStripComboBox
         Me.ToolStripSeparator4 = New System.Windows.Forms.ToolStripSeparator
-        Me.btnIndentred = New System.Windows.Forms.ToolStripButton
-        Me.btnIndnetinc = New System.Windows.Forms.ToolStripButton
+        Me.btnIndentDec = New System.Windows.Forms.ToolStripButton
+        Me.btnIndentInc = New System.Windows.Forms.ToolStripButton
         Me.ToolStripSeparator6 = New System.Windows.Forms.ToolStripSeparator
         Me.btnImage = New System.Windows.Forms.ToolStripButton
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator
@@ -181,7 +181,7 @@ Partial Class frmMain
         '
         'ToolStrip1
         '
-        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btnNew, Me.btnOpen, Me.btnSave, Me.btnPreview, Me.btnPrint, Me.ToolStripSeparator5, Me.btnBold, Me.btnItalic, Me.btnUnderline, Me.txtFont, Me.btnFont, Me.btnBackColor, Me.ToolStripSeparator3, Me.LeftAlign, Me.Centered, Me.RightAlign, Me.ToolStripSeparator2, Me.ToolStripButton1, Me.cboIndent, Me.ToolStripSeparator4, Me.btnIndentred, Me.btnIndnetinc, Me.ToolStripSeparator6, Me.btnImage, Me.ToolStripSeparator1, Me.btnAttachments, Me.btnImportant, Me.btnLow})
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btnNew, Me.btnOpen, Me.btnSave, Me.btnPreview, Me.btnPrint, Me.ToolStripSeparator5, Me.btnBold, Me.btnItalic, Me.btnUnderline, Me.txtFont, Me.btnFont, Me.btnBackColor, Me.ToolStripSeparator3, Me.LeftAlign, Me.Centered, Me.RightAlign, Me.ToolStripSeparator2, Me.ToolStripButton1, Me.cboIndent, Me.ToolStripSeparator4, Me.btnIndentDec, Me.btnIndentInc, Me.ToolStripSeparator6, Me.btnImage, Me.ToolStripSeparator1, Me.btnAttachments, Me.btnImportant, Me.btnLow})
         Me.ToolStrip1.Name = "ToolStrip1"
         Me.ToolStrip1.Location = New System.Drawing.Point(0, 0)
         Me.btnNew.Text = "New"
@@ -203,8 +203,8 @@ Partial Class frmMain
         Me.cboIndent.Name = "cboIndent"
         Me.cboIndent.Items.AddRange(New Object() {"0", "10", "20", "30", "40", "50"})
         Me.cboIndent.Size = New System.Drawing.Size(50, 23)
-        Me.btnIndentred.Text = "Indent -"
-        Me.btnIndnetinc.Text = "Indent +"
+        Me.btnIndentDec.Text = "Indent -"
+        Me.btnIndentInc.Text = "Indent +"
         Me.btnImage.Text = "Image"
         Me.btnAttachments.Text = "Attach"
         Me.btnImportant.Text = "High"
@@ -470,8 +470,8 @@ Partial Class frmMain
     Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
     Friend WithEvents cboIndent As System.Windows.Forms.ToolStripComboBox
     Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents btnIndentred As System.Windows.Forms.ToolStripButton
-    Friend WithEvents btnIndnetinc As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnIndentDec As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnIndentInc As System.Windows.Forms.ToolStripButton
     Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents btnImage As System.Windows.Forms.ToolStripButton
     Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator

@@ -300,7 +300,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' True once the text changed since the last new, open or save.
     ''' </summary>
-    Public ReadOnly Property IsDiry() As Boolean
+    Public ReadOnly Property IsDirty() As Boolean
         Get
             Return bDirty
         End Get
@@ -348,14 +348,14 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub btnNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNew.Click
-        If Me.IsDiry AndAlso SaveDoc(True) = False Then Exit Sub
+        If Me.IsDirty AndAlso SaveDoc(True) = False Then Exit Sub
         RichTextBox1.Clear()
         FileName = ""
         bDirty = False
     End Sub
 
     Private Sub btnOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpen.Click
-        If Me.IsDiry AndAlso SaveDoc(True) = False Then Exit Sub
+        If Me.IsDirty AndAlso SaveDoc(True) = False Then Exit Sub
         Dim d As New OpenFileDialog
         d.Filter = "Rich Text Format | *.rtf"
         If d.ShowDialog = DialogResult.OK Then
@@ -429,11 +429,11 @@ Partial Public Class frmMain
         RichTextBox1.SelectionIndent = Val(cboIndent.Text)
     End Sub
 
-    Private Sub btnIndnetinc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnIndnetinc.Click
+    Private Sub btnIndentInc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnIndentInc.Click
         RichTextBox1.SelectionIndent += 10
     End Sub
 
-    Private Sub btnIndentred_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnIndentred.Click
+    Private Sub btnIndentDec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnIndentDec.Click
         RichTextBox1.SelectionIndent = Math.Max(0, RichTextBox1.SelectionIndent - 10)
     End Sub
 

@@ -52,9 +52,9 @@ Public Class EditorTests
             f.btnBold.PerformClick()
             Assert.True(f.btnBold.Checked)
             WithDialogs(Sub() f.btnSave.PerformClick(), Sub(d) TypeFileName(d, path))
-            Assert.False(f.IsDiry)
+            Assert.False(f.IsDirty)
             f.RichTextBox1.AppendText("!")
-            Assert.True(f.IsDiry)
+            Assert.True(f.IsDirty)
 
             ' New on a changed document asks to save first; Cancel keeps the text.
             Assert.Single(WithDialogs(Sub() f.btnNew.PerformClick(), Sub(d) Press(d, "Cancel")))
@@ -63,7 +63,7 @@ Public Class EditorTests
             ' Open: "No" drops the change, then the saved file comes back with its bold word.
             WithDialogs(Sub() f.btnOpen.PerformClick(), Sub(d) If d.Controls.OfType(Of ComboBox).Any() Then TypeFileName(d, path) Else Press(d, "No"))
             Assert.Equal("Hello bold world", f.RichTextBox1.Text.TrimEnd()) ' Mono reads the closing \par as a line end
-            Assert.False(f.IsDiry)
+            Assert.False(f.IsDirty)
             f.RichTextBox1.Select(6, 4)
             Assert.True(f.RichTextBox1.SelectionFont.Bold)
             f.RichTextBox1.Select(0, 5)

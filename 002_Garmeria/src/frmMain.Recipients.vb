@@ -1,11 +1,4 @@
-Imports gudusoft.gsqlparser
-Imports System.IO
-Imports System.Windows.Forms.ComboBox
-Imports System.Web.Mail
-
-
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
     Private dReader As cDataReader
 
@@ -348,7 +341,7 @@ Partial Public Class frmMain
             dgContacts.Refresh()
             ' Columns are first sized to their content; if together they are narrower than the
             ' grid, they are stretched to fill it.
-            If GetCOlWidth() < dgContacts.Width Then
+            If GetColWidth() < dgContacts.Width Then
                 dgContacts.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
             Else
                 dgContacts.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
@@ -395,7 +388,7 @@ Partial Public Class frmMain
         btnSend.Enabled = dgContacts.RowCount > 0
     End Sub
 
-    Public Function GetCOlWidth()
+    Public Function GetColWidth()
         Dim d As DataGridViewColumn
         Dim TotWidth As Long
         For Each d In dgContacts.Columns

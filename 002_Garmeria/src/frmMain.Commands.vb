@@ -1,12 +1,4 @@
-Imports System.Web.Mail
-Imports System.Security.Cryptography.X509Certificates
-
-Imports System.Security.Cryptography
-Imports System.Net.Mail
-Imports System.Web
-
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
     Public Structure Attachment
         Public FileName As String
@@ -527,7 +519,7 @@ Partial Public Class frmMain
 
         ' Unsaved changes are offered for saving first. If the save returns False, the import is
         ' abandoned.
-        If Me.IsDiry = True Then
+        If Me.IsDirty = True Then
             If SaveDoc(True) = False Then
                 lblStatus.Text = "Ready"
                 Me.Cursor = Cursors.Default
