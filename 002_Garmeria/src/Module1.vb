@@ -301,11 +301,11 @@ Module Module1
     Public Function GetTimeStamp() As String
         ' Month and day are not zero-padded. Hours and minutes are, as four digits in 24-hour
         ' form.
-        Return Now.Year & "_" & Now.Month & "_" & Now.Day & "_" & Format(Now, "HHmm").ToString()
+        Return Now.Year & "_" & Now.Month & "_" & Now.Day & "_" & Format(Now, "HHmm")
     End Function
     Public Function GetUniqueImgName() As String
         ' The minute it was made, then a new GUID, so every call gives a name of its own.
-        Return Now.Year & Now.Month & Now.Day & Format(Now, "HHmm").ToString() & Guid.NewGuid().ToString("N") & ".png"
+        Return Now.Year & Now.Month & Now.Day & Format(Now, "HHmm") & Guid.NewGuid().ToString("N") & ".png"
     End Function
 
     Public Function GetLogPath() As String

@@ -706,11 +706,11 @@ FullStop:
 ' run ask again. Offline mode is switched off whichever delivery method was used.
 UserCancel:
         Me.AllowStaticContent = eStaticContentAllowed.NotSet
-        Dim updatedilog As New UpdateFormCallback(AddressOf UpdateForm)
+        Dim updateCallback As New UpdateFormCallback(AddressOf UpdateForm)
         StartStop = eStartStop.Finish
         OutlookOffline(Outlook, False)
         Try
-            MainForm.Invoke(updatedilog)
+            MainForm.Invoke(updateCallback)
         Catch ex As Exception
         End Try
 
@@ -1031,7 +1031,7 @@ FN:
         End While
         Timer1.Enabled = False
         Dim objImg As mshtml.HTMLImg
-        For Each objImg In CType(doc.Document, mshtml.DispHTMLDocument).getElementsByTagName("img")
+        For Each objImg In doc.Document.getElementsByTagName("img")
             ' The image must already be in the temp "images" folder under the file name taken from
             ' its src. Only that name is kept, not the original folder.
             Dim sFile As String = System.IO.Path.GetTempPath() & "images\" & GetFile(objImg.getAttribute("src", 0))
@@ -1089,7 +1089,7 @@ FN:
         End While
         Timer1.Enabled = False
         Dim objImg As mshtml.HTMLImg
-        For Each objImg In CType(doc.Document, mshtml.DispHTMLDocument).getElementsByTagName("img")
+        For Each objImg In doc.Document.getElementsByTagName("img")
             ' The source image is expected in the temp "images" folder, as for embedding.
             Dim sFile As String = System.IO.Path.GetTempPath() & "images\" & GetFile(objImg.getAttribute("src", 0))
 

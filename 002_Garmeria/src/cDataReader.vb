@@ -321,21 +321,21 @@ Public Class cDataReader
 
 
         '$$ does not go down to IVxxxx, but seems to bug out
-        Dim OleData As String
+        Dim strSQL As String
         If Sheet <> "" Then
             ' A1:IV65536 is the full grid of an Excel 97-2003 sheet: 256 columns and 65536 rows.
-            OleData = "SELECT * FROM [" & Sheet & "$A1:IV65536]"
+            strSQL = "SELECT * FROM [" & Sheet & "$A1:IV65536]"
         Else
-            OleData = "SELECT * FROM [" & GetFile(FileName) & "]"
+            strSQL = "SELECT * FROM [" & GetFile(FileName) & "]"
         End If
 
         ' Sheets come from Sheets with their last character cut, so "'My Sheet$'" arrives as "'My
         ' Sheet$". The query then reads "['My Sheet$$A1:IV65536]", and these two replaces turn it
         ' into "[My Sheet$A1:IV65536]".
-        OleData = OleData.Replace("$$", "$")
-        OleData = OleData.Replace("'", "")
+        strSQL = strSQL.Replace("$$", "$")
+        strSQL = strSQL.Replace("'", "")
 
-        Dim da As New OleDbDataAdapter(OleData, OleConn)
+        Dim da As New OleDbDataAdapter(strSQL, OleConn)
 
 
         Dim dt As New DataTable()
@@ -374,17 +374,17 @@ Public Class cDataReader
                     End Try
                 End If
 
-                Dim OleData As String
+                Dim strSQL As String
                 Select Case QueryType
                     ' Only Table wraps the name in SELECT * FROM. SQL and StoredProc text is sent
                     ' unchanged.
                     Case eQueryType.Table
-                        OleData = "SELECT * FROM " & Query
+                        strSQL = "SELECT * FROM " & Query
                     Case Else
-                        OleData = Query
+                        strSQL = Query
                 End Select
 
-                Dim da As New OleDbDataAdapter(OleData, OleConn)
+                Dim da As New OleDbDataAdapter(strSQL, OleConn)
                 Dim dt As New DataTable()
                 Dim ds As New DataSet()
 
@@ -409,15 +409,15 @@ Public Class cDataReader
                     End Try
                 End If
 
-                Dim OleData As String
+                Dim strSQL As String
                 Select Case QueryType
                     Case eQueryType.Table
-                        OleData = "SELECT * FROM " & Query
+                        strSQL = "SELECT * FROM " & Query
                     Case Else
-                        OleData = Query
+                        strSQL = Query
                 End Select
 
-                Dim da As New OdbcDataAdapter(OleData, ODBCConn)
+                Dim da As New OdbcDataAdapter(strSQL, ODBCConn)
                 Dim dt As New DataTable()
                 Dim ds As New DataSet()
 

@@ -232,9 +232,7 @@ Public Class cMailer
 
         Try
             ' An unreadable template raises error 904.
-            Dim HTML As String = ReadFile(FileName)
-
-            MailMessage.Body = HTML
+            MailMessage.Body = ReadFile(FileName)
         Catch ex As Exception
             Err.Raise(904, ex.Source, "Error adding body from template")
         End Try
@@ -414,10 +412,10 @@ Public Class cMailer
     End Sub
     Public Function GetTimeStamp() As String
 
-        ' Month, day and hour parts are not zero-padded. For example, March gives "_3_", so names
-        ' do not sort in time order.
+        ' Month and day parts are not zero-padded. For example, March gives "_3_", so names do not
+        ' sort in time order.
         Return Now.Year & "_" & Now.Month & "_" & Now.Day & "_" & _
-                             Format(Now, "HHmm").ToString
+                             Format(Now, "HHmm")
     End Function
 
     Public Function GetLogPath() As String
@@ -458,18 +456,18 @@ Public Class cMailer
         For Each I In H.Document.getElementsByTagName("img")
 
             Dim ImgPath As String = GetFile(I.getAttribute("src").ToString)
-            Dim CID As String
+            Dim SrcPath As String
             ' A cid: source is mapped to the temp images folder as "<id>.png". Any other source
             ' keeps its own file name there.
             If ImgPath.IndexOf("cid:") >= 0 Then
-                CID = IO.Path.GetTempPath & "images\" & ImgPath.Replace("cid:", "") & ".png"
+                SrcPath = IO.Path.GetTempPath & "images\" & ImgPath.Replace("cid:", "") & ".png"
 
             Else
-                CID = IO.Path.GetTempPath & "images\" & GetFile(I.getAttribute("src"))
+                SrcPath = IO.Path.GetTempPath & "images\" & GetFile(I.getAttribute("src"))
 
             End If
 
-            Dim RTL As String
+            Dim ImageUrl As String
             Dim ImgDir As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\garmeria\images\"
             ImgDir = ImgDir.Replace("\\", "\")
             Dim FileName As String
@@ -488,12 +486,12 @@ Public Class cMailer
             FileName = ImgDir
 
             Try
-                IO.File.Copy(CID, FileName)
+                IO.File.Copy(SrcPath, FileName)
             Catch ex As Exception
 
             End Try
 
-            RTL = My.Settings.UploadURL.Trim & GetFile(FileName)
+            ImageUrl = My.Settings.UploadURL.Trim & GetFile(FileName)
 
             ' The src now points at the local copy, whether or not the copy succeeded.
             I.setAttribute("src", "File:///" & FileName, 1)
@@ -580,7 +578,7 @@ Public Class cMailer
             If e.Cancelled Then
                 iFail += 1
                 AddError(Message.Subject, recipient.DisplayName.ToString, recipient.Address.ToString, "Cancelled", Message.Body, R)
-                GoTo b
+                GoTo Done
             End If
         Catch ex As Exception
 
@@ -590,7 +588,7 @@ Public Class cMailer
             If Not (e.Error Is Nothing) Then
                 iFail += 1
                 AddError(Message.Subject, recipient.DisplayName.ToString, recipient.Address.ToString, e.Error.Message, Message.Body, R)
-                GoTo b
+                GoTo Done
             End If
         Catch ex As Exception
 
@@ -599,7 +597,7 @@ Public Class cMailer
         ' Reached only when the send was neither cancelled nor failed.
         iSuccess += 1
         AddSuccess(Message.Subject, recipient.DisplayName.ToString, recipient.Address.ToString, Message.Body)
-b:
+Done:
         ' Uses >= so the log is still written if counts go past the built total.
         If MailsProcessed() >= iMailCount Then
             State = eState.Ready

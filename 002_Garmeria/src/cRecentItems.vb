@@ -37,7 +37,7 @@ Public Class cRecentItems
         For I = 9 To 1 Step -1
             S = GetSetting(AppName, "Config", "File" & I.ToString, "")
             If S <> "" Then
-                SaveSetting(AppName, "Config", "File" & I + 1.ToString, S)
+                SaveSetting(AppName, "Config", "File" & (I + 1).ToString, S)
             End If
 
         Next

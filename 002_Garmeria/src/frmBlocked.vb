@@ -46,8 +46,7 @@ Public Class frmBlocked
         If DsEmail Is Nothing Or DsEmail.Tables.Count = 0 Then
         Else
             Try
-                Dim NewRow As DataRow = DsEmail.Tables(0).Rows.Find(Email)
-                DsEmail.Tables(0).Rows.Remove(NewRow)
+                DsEmail.Tables(0).Rows.Remove(DsEmail.Tables(0).Rows.Find(Email))
                 Return 1
             Catch ex As Exception
             End Try
@@ -68,11 +67,11 @@ Public Class frmBlocked
     Public Sub AddEmails(ByVal Emails As String)
         ' Blank lines become empty entries, which AddEmail rejects.
         Dim aEmails() As String = Split(Emails, vbCrLf)
-        Dim refCount, RefInt As Integer
+        Dim refCount, Added As Integer
         Try
             If aEmails.Length > 0 Then
                 For refCount = 0 To aEmails.Length - 1
-                    If Not EmailExists(aEmails(refCount)) Then RefInt = RefInt + AddEmail(aEmails(refCount).ToString)
+                    If Not EmailExists(aEmails(refCount)) Then Added = Added + AddEmail(aEmails(refCount))
                 Next refCount
             End If
         Catch ex As Exception
@@ -90,10 +89,10 @@ Public Class frmBlocked
         End Try
 
         LoadDomains()
-        If RefInt = 1 Then
-            MsgBox(RefInt & " email added", MsgBoxStyle.Information)
+        If Added = 1 Then
+            MsgBox(Added & " email added", MsgBoxStyle.Information)
         Else
-            MsgBox(RefInt & " emails added", MsgBoxStyle.Information)
+            MsgBox(Added & " emails added", MsgBoxStyle.Information)
         End If
     End Sub
     Public Sub SaveFile()
@@ -189,9 +188,9 @@ Public Class frmBlocked
         Catch ex As Exception
         End Try
         Me.cboDomain.Items.Clear()
-        Dim refTotal As Integer
-        For refTotal = 1 To Domains.Count
-            Me.cboDomain.Items.Add(Domains.Item(refTotal).ToString.ToLower)
+        Dim i As Integer
+        For i = 1 To Domains.Count
+            Me.cboDomain.Items.Add(Domains.Item(i).ToString.ToLower)
         Next
         cboDomain.Sorted = True
     End Sub
@@ -226,7 +225,7 @@ Public Class frmBlocked
     End Sub
     Public Sub RemoveMail()
         Dim Mails As New Collection
-        Dim refCount, NewRef As Integer
+        Dim refCount, Deleted As Integer
         If lstEmail.SelectedItems.Count > 0 Then
             Dim msg As String
             If lstEmail.SelectedItems.Count = 1 Then
@@ -250,11 +249,11 @@ Public Class frmBlocked
             ' still saved.
             For refCount = 1 To Mails.Count
                 Try
-                    If DeleteEmail(Mails(refCount)) = 1 Then NewRef = NewRef + 1
+                    If DeleteEmail(Mails(refCount)) = 1 Then Deleted = Deleted + 1
                 Catch ex As Exception
                 End Try
             Next
-            If NewRef > 0 Then
+            If Deleted > 0 Then
                 ' Setting the source to Nothing first forces the list to rebind to the changed
                 ' table.
                 Me.lstEmail.DataSource = Nothing

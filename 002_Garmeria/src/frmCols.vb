@@ -45,14 +45,14 @@ Public Class frmCols
 
     End Sub
 
-    Public Sub New(ByVal MailingList As String, ByVal Contacts As DataTable, ByVal FrmMain As frmMailing)
+    Public Sub New(ByVal MailingList As String, ByVal Contacts As DataTable, ByVal MailingForm As frmMailing)
         InitializeComponent()
         Me.Contacts = Contacts
         Me.MailingList = MailingList
         ' Contacts must be assigned before this call, because GetColumns reads its columns and
         ' would fail if the field were still Nothing.
         Columns = GetColumns()
-        FrmMailing = FrmMain
+        FrmMailing = MailingForm
     End Sub
 
     Public Function GetColumns() As DataTable
@@ -134,30 +134,30 @@ Public Class frmCols
         SaveMailing()
     End Sub
 
-    Public Sub SaveChanges(Optional ByVal OrigCell As String = "", Optional ByVal NewCell As String = "")
+    Public Sub SaveChanges(Optional ByVal OldName As String = "", Optional ByVal NewName As String = "")
         Me.Cursor = Cursors.WaitCursor
         lblStatus.Text = "Saving changes..."
         Me.Refresh()
         Application.DoEvents()
 
         Dim dc As DataColumn
-        Dim newc As DataTable = New DataTable("Contacts")
+        Dim NewContacts As DataTable = New DataTable("Contacts")
         GetColumns()
 
         ' The new schema follows the rows of Columns, so a column removed from the grid is left
         ' out of the rebuilt table.
         For Each dr As DataRow In Columns.Rows
-            If dr("ColumnName").ToString.ToLower.Trim = OrigCell.Trim.ToLower Then
-                newc.Columns.Add(NewCell)
+            If dr("ColumnName").ToString.ToLower.Trim = OldName.Trim.ToLower Then
+                NewContacts.Columns.Add(NewName)
             Else
-                newc.Columns.Add(dr("ColumnName"))
+                NewContacts.Columns.Add(dr("ColumnName"))
             End If
         Next
 
         Try
             For Each dr As DataRow In Contacts.Rows
-                Dim ndr As DataRow = newc.NewRow()
-                For Each dc In newc.Columns
+                Dim ndr As DataRow = NewContacts.NewRow()
+                For Each dc In NewContacts.Columns
                     Try
                         ' Columns missing from the old table, such as a newly added one, throw
                         ' here and stay empty in the new row.
@@ -168,8 +168,8 @@ Public Class frmCols
                 Next
                 ' The renamed column does not exist in the old row, so the loop above left it
                 ' empty and its data is copied here from the old name.
-                If OrigCell <> "" And NewCell <> "" Then ndr(NewCell) = dr(OrigCell).ToString
-                newc.Rows.Add(ndr)
+                If OldName <> "" And NewName <> "" Then ndr(NewName) = dr(OldName).ToString
+                NewContacts.Rows.Add(ndr)
             Next
         Catch ex As Exception
 
@@ -178,8 +178,8 @@ Public Class frmCols
 
         ' If copying stopped partway, the row counts differ and the previous Contacts table is
         ' kept.
-        If newc.Rows.Count = Contacts.Rows.Count Then
-            Contacts = newc
+        If NewContacts.Rows.Count = Contacts.Rows.Count Then
+            Contacts = NewContacts
         End If
         dgColumns.DataSource = Columns
 

@@ -4,7 +4,6 @@ Public Class frmLog
 
     Private Sub frmLog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim dtLog As DataTable
-        Dim files As String()
 
         dtLog = New DataTable("Logs")
         dtLog.Columns.Add("Created", Type.GetType("System.DateTime"))
@@ -12,8 +11,7 @@ Public Class frmLog
         dtLog.Columns.Add("LogName")
 
         Try
-            files = System.IO.Directory.GetFiles(GetLogPath)
-            For Each file As String In files
+            For Each file As String In System.IO.Directory.GetFiles(GetLogPath)
                 Dim fil As New System.IO.FileInfo(file)
                 If fil.Extension = ".log" Then
                     Dim logrow As DataRow = dtLog.NewRow
@@ -119,10 +117,7 @@ Public Class frmLog
     Public Sub ShowPreview(ByVal Row As Integer)
         ' A header click passes row -1.
         If Row < 0 Then Exit Sub
-        Dim body As String
-        body = dgResults.Rows(Row).Cells("Body").Value
-
-        Dim frmPrev As New frmPreview(body)
+        Dim frmPrev As New frmPreview(dgResults.Rows(Row).Cells("Body").Value)
         frmPrev.ShowDialog()
     End Sub
 

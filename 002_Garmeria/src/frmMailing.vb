@@ -441,10 +441,10 @@ Public Class frmMailing
         SplitDetails = Details.Split(Chr(13))
 
         For i = 0 To SplitDetails.Length - 1
-            SplitField = SplitDetails(i).ToString().Split(":")
+            SplitField = SplitDetails(i).Split(":")
             If SplitField.Length = 2 Then
-                Field = SplitField(0).ToString.Trim
-                Value = SplitField(1).ToString.Trim
+                Field = SplitField(0).Trim
+                Value = SplitField(1).Trim
 
                 If Value.IndexOf("@") > -1 Then
                     If IsValidEmail(Value) Then
@@ -580,7 +580,7 @@ Public Class frmMailing
         Dim Added As Integer
         Dim Col As DataColumn
         Dim EmailField As String
-        Dim SplitField() As String
+        Dim SplitDetails() As String
         Dim Row As DataRow
 
         ' A contact can only be added while at least one mailing list is loaded.
@@ -598,38 +598,38 @@ Public Class frmMailing
 
         RemoveHandler dgContacts.CellValidating, AddressOf ValidateCell
 
-        Dim xparams As New Collection
-        Dim xparam As Field
-        Dim xmlParams As String()
-        xmlParams = New String() {""}
-
+        Dim DetailFields As New Collection
+        Dim DetailField As Field
+        Dim SplitField As String()
         SplitField = New String() {""}
+
+        SplitDetails = New String() {""}
 
 
         ' Details holds lines separated by CR, each written as "Field: Value". A line with more or
         ' fewer than one colon is dropped, so "Time: 10:30" is ignored.
-        SplitField = Details.Split(Chr(13))
+        SplitDetails = Details.Split(Chr(13))
 
-        For Cnt = 0 To SplitField.Length - 1
-            xmlParams = SplitField(Cnt).ToString().Split(":")
-            If xmlParams.Length = 2 Then
+        For Cnt = 0 To SplitDetails.Length - 1
+            SplitField = SplitDetails(Cnt).Split(":")
+            If SplitField.Length = 2 Then
 
-                xparam = New Field
+                DetailField = New Field
 
-                xparam.Field = xmlParams(0).ToString.Trim
-                xparam.Value = xmlParams(1).ToString.Trim
+                DetailField.Field = SplitField(0).Trim
+                DetailField.Value = SplitField(1).Trim
 
                 ' A value that is a valid address replaces the Email argument instead of filling a
                 ' column.
-                If xparam.Value.IndexOf("@") > -1 Then
-                    If IsValidEmail(xparam.Value) Then
-                        Email = xparam.Value
+                If DetailField.Value.IndexOf("@") > -1 Then
+                    If IsValidEmail(DetailField.Value) Then
+                        Email = DetailField.Value
 
                     Else
-                        xparams.Add(xparam)
+                        DetailFields.Add(DetailField)
                     End If
                 Else
-                    xparams.Add(xparam)
+                    DetailFields.Add(DetailField)
 
                 End If
             End If
@@ -641,11 +641,11 @@ Public Class frmMailing
                 Row = Contacts.NewRow
                 Row.Item(GetEmailField) = Email
                 ' A VB Collection is 1-based.
-                For Cnt = 1 To xparams.Count
-                    xparam = xparams.Item(Cnt)
+                For Cnt = 1 To DetailFields.Count
+                    DetailField = DetailFields.Item(Cnt)
                     Try
                         ' A field with no matching column throws, and only that field is skipped.
-                        Row.Item(xparam.Field) = xparam.Value
+                        Row.Item(DetailField.Field) = DetailField.Value
                     Catch ex As Exception
 
                     End Try
@@ -933,7 +933,7 @@ Public Class frmMailing
 
     End Function
 
-    Private Sub btnAddColumn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEditColumns.Click
+    Private Sub btnEditColumns_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEditColumns.Click
         Dim Frm As New frmCols(ActiveMailingList, Contacts, Me)
         Frm.ShowDialog()
 

@@ -1,4 +1,3 @@
-Imports RichTextBoxPrintCtrl.RichTextBoxPrintCtrl
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmMain
     Inherits System.Windows.Forms.Form
