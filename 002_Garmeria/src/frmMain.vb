@@ -197,9 +197,6 @@ Partial Public Class frmMain
     ''' </summary>
     Private WithEvents Web As WebBrowser
     Private WithEvents Timer1 As Timer
-End Class
-
-Partial Public Class frmMain
 
 #Region " Start "
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
